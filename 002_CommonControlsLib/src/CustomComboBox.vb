@@ -1,0 +1,9 @@
+Imports CommonControlsLib.Controls
+
+''' <summary>
+''' カスタムコンボボックスコントロール。
+''' </summary>
+''' <remarks></remarks>
+Partial Class CustomComboBox
+
+End Class

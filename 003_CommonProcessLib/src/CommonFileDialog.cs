@@ -1,0 +1,86 @@
+using System;
+using System.Windows.Forms;
+
+namespace CommonProcessLib
+{
+    /// <summary>
+    /// 共通のファイルダイアログ
+    /// </summary>
+    public class CommonFileDialog
+    {
+
+        /// <summary>
+        /// 保存用のファイルダイアログを表示(Excelファイル専用)
+        /// </summary>
+        /// <param name="FileName">選択したファイルパスを取った文字列のリファレンス引数</param>
+        /// <param name="newFileName">初期ファイル名</param>
+        /// <param name="Filter">フィルター</param>
+        /// <returns>ダイアログ結果</returns>
+        /// <remarks>選択したファイルパスはFileName引数の指すアドレスに格納される</remarks>
+        public static DialogResult showSaveFileDialog(ref string FileName, string newFileName, string Filter)
+        {
+            var saveFileDialog1 = new SaveFileDialog();
+            
+            //ファイル名
+            saveFileDialog1.FileName = newFileName;
+            //ディレクトリ
+            saveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
+            //フィルター
+            saveFileDialog1.Filter = Filter;
+            // The filter index is one-based, so 1 selects the first entry of the filter passed in.
+            saveFileDialog1.FilterIndex = 1;
+            //タイトル
+            saveFileDialog1.Title = "保存先のファイルを選択してください";
+            //ダイアログを開く際に現在のディレクトリを復元するか
+            saveFileDialog1.RestoreDirectory = true;
+            //同じファイル名の存在するファイルを保存しようとしたときに警告するか
+            saveFileDialog1.OverwritePrompt = true;
+            //存在しないパスが指定されたとき警告を表示するか
+            saveFileDialog1.CheckPathExists = true;
+
+            //ダイアログを表示する
+            var res = saveFileDialog1.ShowDialog();
+            //ダイアログの選択結果が「OK」だったら「TRUE」
+            if (res == DialogResult.OK)
+                FileName = saveFileDialog1.FileName;
+            // FileName is changed only on OK; when cancelled, the caller's value is kept.
+            return res;
+        }
+
+        /// <summary>
+        /// 読み込み用のファイルダイアログを表示(Excelファイル専用)
+        /// </summary>
+        /// <returns>ダイアログ結果</returns>
+        /// <param name="FileName">選択したファイルパスを取った文字列のリファレンス引数</param>
+        /// <remarks>選択したファイルパスはFileName引数の指すアドレスに格納される</remarks>
+        public static DialogResult showLoadFileDialog(ref string FileName)
+        {
+            var openFileDialog = new OpenFileDialog();
+
+            
+            openFileDialog.FileName = string.Empty;
+            //ディレクトリ
+            openFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
+            //フィルター
+            openFileDialog.Filter = @"Excelファイル(*.xls)|*.xls;";
+            // The filter has only one entry, and here the index is 2.
+            openFileDialog.FilterIndex = 2;
+            //タイトル
+            openFileDialog.Title = "開くファイルを選択してください";
+            //ダイアログを開く際に現在のディレクトリを復元するか
+            openFileDialog.RestoreDirectory = true;
+            //存在しないパスが指定されたとき警告を表示するか
+            openFileDialog.CheckFileExists = true;
+            // CheckFileExists makes the dialog refuse names of files that do not exist.
+            openFileDialog.CheckPathExists = true;
+
+            //ダイアログを表示する
+            var res = openFileDialog.ShowDialog();
+            //ダイアログの選択結果が「OK」だったら「TRUE」
+            if (res == DialogResult.OK)
+                FileName = openFileDialog.FileName;
+            // FileName is changed only on OK; when cancelled, the caller's value is kept.
+            return res;
+        }
+    }
+}

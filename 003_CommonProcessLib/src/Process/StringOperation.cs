@@ -1,0 +1,127 @@
+using System;
+using System.Text;
+using CommonClassLib.Types.Db.Tables;
+using CommonClassLib.Types.Db.Tables.PostgreSQL;
+
+namespace CommonProcessLib.Process
+{
+    public class StringOperation
+    {
+        /// <summary>
+        /// All byte counts and cuts in this class use Shift_JIS, where most Japanese characters
+        /// take 2 bytes and ASCII takes 1.
+        /// </summary>
+        private static string ENCODINGTYPE = "Shift_JIS";
+
+        /// <summary>
+        /// 文字列の左からByteSize分取り出す
+        /// </summary>
+        /// <param name="aTarget">対象文字列</param>
+        /// <param name="ByteSize">取り出すバイト数</param>
+        /// <returns>取り出した文字列</returns>
+        public static string LeftByte(string aTarget, int ByteSize)
+        {
+            string result = aTarget;
+
+            if (ByteSize < 0)
+            {
+                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
+                throw ex;
+            }
+
+            // Strings that already fit, including null or empty ones whose count is 0, are
+            // returned unchanged.
+            if (GetByteCount(aTarget) > ByteSize)
+            {
+                result = MidByte(aTarget, 1, ByteSize);
+            
+                //バイト数を超えるようなら、一文字削る
+                if (GetByteCount(result) > ByteSize)
+                {
+                    // A cut in the middle of a 2-byte character decodes to a replacement char that
+                    // still counts bytes, so the last char is dropped. With "あいう" and 3 bytes, the
+                    // cut gives "あ" plus a fragment, and the result becomes "あ".
+                    result = result.Substring(0, result.Length - 1);
+                }
+
+            }
+
+            return result;
+        }
+
+
+
+        public static string MidByte(string target, int StartValue)
+        {
+            byte[] temp;
+            System.Text.Encoding encoding = System.Text.Encoding.GetEncoding(
+                        ENCODINGTYPE);
+
+            temp = encoding.GetBytes(target);
+            
+            // StartValue is 1-based; 1 returns the whole string.
+            return encoding.GetString(temp, StartValue - 1, temp.Length - StartValue + 1);
+        }
+
+        public static string MidByte(string aTarget, int StartValue, int ByteSize)
+        {
+            string result = aTarget;
+
+            if (StartValue <= 0)
+            {
+                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
+                throw ex;
+            }
+
+            if (ByteSize < 0)
+            {
+                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
+                throw ex;
+            }
+
+            // When the string already fits within ByteSize, it is returned whole and StartValue is
+            // ignored.
+            if (GetByteCount(result) > ByteSize)
+            {
+
+                byte[] temp;
+                System.Text.Encoding encoding = System.Text.Encoding.GetEncoding(
+                          ENCODINGTYPE);
+
+                temp = encoding.GetBytes(aTarget);
+                
+                // StartValue is converted to a 0-based byte offset, and the cut may split a 2-byte
+                // character.
+                result = encoding.GetString(temp, StartValue - 1, ByteSize);
+            }
+
+            return result;
+        }
+
+        /// <summary>
+        /// 文字列の右からByteSize分取り出す
+        /// </summary>
+        /// <param name="target">対象文字列</param>
+        /// <param name="ByteSize">取り出すバイト数</param>
+        /// <returns>取り出した文字列</returns>
+        public static string RightByte(string target, int ByteSize)
+        {
+            byte[] temp;
+            System.Text.Encoding encoding = System.Text.Encoding.GetEncoding(
+                        ENCODINGTYPE);
+            temp = encoding.GetBytes(target);
+            // ByteSize larger than the byte length makes the offset negative and GetString throws.
+            return encoding.GetString(temp, temp.Length - ByteSize, ByteSize);
+        }
+       
+        public static int GetByteCount(string aTarget)
+        {
+            // Null is treated as zero bytes, so callers may pass null.
+            if (string.IsNullOrEmpty(aTarget))
+            {
+                return 0;
+            }
+            return System.Text.Encoding.GetEncoding(ENCODINGTYPE).GetByteCount(aTarget);            
+        }
+    }
+}

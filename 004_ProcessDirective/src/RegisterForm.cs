@@ -1,0 +1,900 @@
+using System;
+using System.Windows.Forms;
+using System.Linq;
+using CommonClassLib;
+using CommonClassLib.Globals;
+using CommonProcessLib;
+using CommonProcessLib.Process;
+using CommonProcessLib.DirectDbAccess.process;
+using CommonControlsLib;
+using CommonClassLib.Types.Db;
+using CommonClassLib.Types.Db.Tables.PostgreSQL;
+using CommonProcessLib.Types;
+using ProcessDirective.Check;
+using ProcessDirective.Register;
+
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.IO;
+
+using System.Collections.Generic;
+
+namespace ProcessDirective
+{
+    public partial class RegisterForm : Form
+    {
+        /// <summary>パーツ情報名称の初期表示用配列</summary>
+        private TextBox[] partsTexts = new TextBox[10];
+        /// <summary>パーツ情報画像の初期表示用配列</summary>
+        private PictureBox[] picBoxs = new PictureBox[10];
+        /// <summary>参照用ボタンの初期表示用配列</summary>
+        private Button[] picButtons = new Button[10];
+        /// <summary>削除ボタンの初期表示用配列</summary>
+        private Button[] delButtons = new Button[10];
+        /// <summary>INVISIBLmanager 用</summary>
+        private Label[] invisiblLabels = new Label[10];
+        /// <summary>INVISIBLEntry 用</summary>
+        private Label[] invisiblEntryLabels = new Label[10];
+
+        /// <summary>PDF画像変換</summary>
+        PdfToImage.PDFConvert converter = new PdfToImage.PDFConvert();
+
+        /// <summary>新規に修正/追加を行ったパーツ情報のリスト</summary>
+        private List<業務マスターTableDataSetType> registData = new List<業務マスターTableDataSetType>();
+
+        /// <summary>新規に修正/追加を行った担当者情報(担当者ファイル-読込ファイル格納)</summary>
+        private int chargeId = 1;
+
+        /// <summary>新規データID</summary>
+        private List<string> NEW_DATA_ID = new List<string>();
+
+        /// <summary>新規データ名</summary>
+        private List<string> NEW_DATA_NAME = new List<string>();
+
+        /// <summary>新規工程情報ID</summary>
+        private List<string> NEW_WRK_INFO_ID = new List<string>();
+
+        /// <summary>新規工程情報名</summary>
+        private List<string> NEW_WRK_INFO_NAME = new List<string>();
+
+        /// <summary>材料情報(クローン)</summary>
+        private List<Dictionary<string, string>> cloneListMaterial = new List<Dictionary<string, string>>();
+        /// <summary>色情報(クローン)</summary>
+        private List<Dictionary<string, string>> cloneListColor = new List<Dictionary<string, string>>();
+        /// <summary>仕上情報(クローン)</summary>
+        private List<Dictionary<string, string>> cloneListFinishing = new List<Dictionary<string, string>>();
+        /// <summary>塗装情報(クローン)</summary>
+        private List<Dictionary<string, string>> cloneListPaint = new List<Dictionary<string, string>>();
+        /// <summary>納入情報(クローン)</summary>
+        private List<Dictionary<string, string>> cloneListDeli = new List<Dictionary<string, string>>();
+        
+        private string TargetPath = string.Empty;
+
+        public RegisterForm()
+        {
+            InitializeComponent();
+        }
+
+        private void RegisterForm_Load(object sender, EventArgs e)
+        {
+            try
+            {
+
+                #region DataGridView を DoubleBuffered 化
+
+                // DoubleBuffered is a protected property, so it is set through reflection to cut
+                // flicker while the parts grid redraws.
+                Type dgvType = typeof(DataGridView);
+                System.Reflection.PropertyInfo dgvPropertyInfo
+                        = dgvType.GetProperty(
+                            "DoubleBuffered",
+                            System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                dgvPropertyInfo.SetValue(this.dgvPartsInfo, true, null);
+
+                #endregion
+
+                this.Text = string.Format("{0} [Rev {1}]", this.Text, InitParam.VERSION);
+                
+                // The form starts in new-entry mode; the clear button sets it back the same way.
+                EntryMode.setMode(true);
+                
+                initHalvelControl();
+
+                //縦スクロールバーを追加
+                this.AutoScroll = true;
+                this.AutoScrollPosition = new Point(0, 0);
+
+                // Fills the suggested next instruction number; the number actually saved is read
+                // from txtDrctvNo.
+                txtNewDirectiveNo.Text = getNewestDirectionNo().ToString();
+
+                //得意先取得(リスト)
+                cmbClient.Create(Client.GetDatasFor取引有りフリガナ昇順().ToArray());
+                cmbClient.ItemSelect();
+
+                //メーカー取得(リスト)
+                cmbMaker.Create(Manufacturer.GetDatas().ToArray());
+                cmbMaker.ItemSelect();
+
+                //部署取得(リスト)
+                cmbMakerUnit.Create(Manufacturer.GetBushoData().ToArray());
+                cmbMakerUnit.ItemSelect();
+
+                cmbHowToDelivery.Create(HowToDelivery.GetDatas().ToArray());
+                cmbHowToDelivery.ItemSelect();
+
+                cmbPrcInfo.Create(ProcessOutline.GetDatas().ToArray());
+                cmbPrcInfo.ItemSelect();
+
+                cmbPrcInfo2.Create(ProcessOutline.GetDatas().ToArray());
+                cmbPrcInfo2.ItemSelect();
+
+                cmbPrcInfo3.Create(ProcessOutline.GetDatas().ToArray());
+                cmbPrcInfo3.ItemSelect();
+
+                cmbPrcInfo4.Create(ProcessOutline.GetDatas().ToArray());
+                cmbPrcInfo4.ItemSelect();
+
+                cmbPrcInfo5.Create(ProcessOutline.GetDatas().ToArray());
+                cmbPrcInfo5.ItemSelect();
+
+                cmbGotData1.Create(ObtainingMaterial.GetDatas().ToArray());
+                cmbGotData1.ItemSelect();
+
+                cmbGotData2.Create(ObtainingMaterial.GetDatas().ToArray());
+                cmbGotData2.ItemSelect();
+
+                cmbGotData3.Create(ObtainingMaterial.GetDatas().ToArray());
+                cmbGotData3.ItemSelect();
+
+                cmbGotData4.Create(ObtainingMaterial.GetDatas().ToArray());
+                cmbGotData4.ItemSelect();
+
+                //社員情報取得(リスト)
+                List<社員マスターTableDataSetType> staffDatas = new List<社員マスターTableDataSetType>();
+                foreach (StaffData data in StaffInfo.GetWithoutGoOffWorkDay())
+                {
+                    staffDatas.Add(data.Get社員());
+                }
+                cmbOperate.Create(staffDatas.ToArray());
+                cmbOperate.ItemSelect();
+
+                cmbctctPerson.Create(ClientPersonInCharge.GetDatas().ToArray());
+                cmbctctPerson.ItemSelect();
+
+                //受注注日初期値入力
+                dtpOrderDay.Value = DateTime.Now;
+                //納入受日初期値入力
+                dtpDeliveryDay.Value = DateTime.Now;
+
+                //ロードエモーダル完了
+                setInitGrid(0);
+                // Set last, so handlers that check initFlag skip the work that fires while the
+                // combos are filled above.
+                initFlag = true;
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                // Any failure while loading closes the form, which still raises FormClosing and
+                // its confirmation prompt.
+                this.Close();
+            }
+        }
+
+        #region FormClosing
+
+        private void RegisterForm_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            try
+            {
+                //Imgフォルダが存在してたらファイル削除する
+                string currentDir = Directory.GetCurrentDirectory();
+                string targetDir = string.Format(@"{0}\{1}", currentDir, "Img");
+
+                if (Directory.Exists(targetDir))
+                {
+                    // Temporary images are deleted before the exit question, so they are gone even
+                    // if the user then cancels closing. Errors while deleting, such as a file
+                    // still in use, are ignored so closing can go on.
+                    Directory.Delete(targetDir, true);
+                }
+            }
+            catch (Exception)
+            {
+            }
+
+            try
+            {
+                //ユーザに終了を促す
+                string endMessage = LblTitle.Text.Trim() + "を終了しますか？";
+                DialogResult dr = MessageBox.Show(endMessage, Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2);
+
+                if (dr == DialogResult.No)
+                {
+                    e.Cancel = true;
+                }
+                else
+                {
+                    e.Cancel = false;
+                }
+                // Settings are saved whether or not closing was cancelled.
+                Properties.Settings.Default.Save();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        #endregion
+
+        #region 登録ボタン
+        /// <summary>
+        /// 登録ボタン実行
+        /// データ登録処理を行う
+        /// </summary>
+        private void btnRegist_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                // Both IDs are reset on every click so values from an earlier save are not carried
+                // into this one.
+                CUST_ID = 0;
+
+                CIP_ID = 0;
+
+                #region 入力チェック
+                #region 出荷予定時刻用入力チェック
+
+                // "  :" is how the masked time box reads when nothing was typed, so an empty time
+                // skips validation. Only a partly or wrongly filled time is rejected.
+                if (mskTxtDelTime.Text != "  :")
+                {
+                    object ob = mskTxtDelTime.ValidateText();
+                    // ValidateText returns null when the text cannot be parsed as the mask's
+                    // ValidatingType, so an out-of-range time such as 25:70 stops the save here.
+                    if (ob == null)
+                    {
+                        string errorMessage = string.Format("時間に正常な値を設定してください。");
+                        MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                        mskTxtDelTime.Focus();
+                        return;
+                    }
+                }
+                #endregion
+
+                #region 日付入力チェック
+                //受注日が納入日を過ぎていたらエラー
+                if (DateTime.Compare(dtpOrderDay.Value.Value, dtpDeliveryDay.Value.Value) > 0)
+                {
+                    string errorMessage = string.Format("受注日が納入日を過ぎています");
+                    MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
+                    return;
+                }
+                #endregion
+
+                #region 指示書NO入力チェック
+                if (txtDrctvNo.Text == "")
+                {
+                    string errorMessage = string.Format("指示書NOが入力されていません");
+                    MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                    return;
+                }
+
+                // Length counts characters, so "ABC1234" (7) passes and "123456" (6) fails; the
+                // content itself is checked afterwards.
+                if (txtDrctvNo.Text.Length < 7)
+                {
+                    string errorMessage = string.Format("指示書NOには最低7桁の入力が必要です");
+                    MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                    return;
+                }
+
+                // Parentheses are rejected separately from the characters listed in
+                // IsProgramCheck's message.
+                if (txtDrctvNo.Text.IndexOf("(") != -1 || txtDrctvNo.Text.IndexOf(")") != -1)
+                {
+                    string errorMessage = string.Format("指示書Noに ( ) は使用できません。");
+                    MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                    return;
+                }
+
+                // Runs after the cheap length and bracket checks so that only one message is shown
+                // per click, the first rule that fails.
+                bool result = IsProgramCheck();
+                if (!result)
+                {
+                    return;
+                }
+
+                #endregion
+
+                #region JobName入力チェック
+                bool bRet = false;
+                string txtVal = txtJobName.Text;
+                bRet = CommonConstantClass.CheckCode(txtVal, "JobName");
+                if (!bRet)
+                {
+                    txtJobName.Focus();
+                    txtJobName.Select(0, txtVal.Length);
+                    return;
+                }
+                #endregion
+
+                #region 備考入力チェック
+                txtVal = txtOtherInfo.Text;
+                bRet = CommonConstantClass.CheckCode(txtVal, "備考");
+                if (!bRet)
+                {
+                    txtOtherInfo.Focus();
+                    txtOtherInfo.Select(0, txtVal.Length);
+                    return;
+                }
+                #endregion
+
+                #region パーツ情報入力チェック
+                // Every grid row is checked, including a trailing new row if the grid allows
+                // adding rows. Cells that are null are skipped, so empty cells never block the
+                // save.
+                int intRecordCount = dgvPartsInfo.RowCount;
+                DataGridViewRow row;
+
+                for (int i = 0; i < intRecordCount; i++)
+                {
+                    row = dgvPartsInfo.Rows[i];
+
+                    #region パーツ名入力チェック
+                    if (row.Cells[dataGridPartsName.Name].Value == null)
+                    {
+                    }
+                    else
+                    {
+                        txtVal = row.Cells[dataGridPartsName.Name].Value.ToString();
+                        bRet = CommonConstantClass.CheckCode(txtVal, "部品名称");
+                        if (!bRet)
+                        {
+                            dgvPartsInfo.Focus();
+                            row.Cells[dataGridPartsName.Name].Selected = true;
+                            return;
+                        }
+                    }
+                    #endregion
+
+                    #region データ名入力チェック
+                    if (row.Cells[dataGridDataName.Name].Value == null)
+                    {
+                    }
+                    else
+                    {
+                        txtVal = row.Cells[dataGridDataName.Name].Value.ToString();
+                        bRet = CommonConstantClass.CheckCode(txtVal, "データ名");
+                        if (!bRet)
+                        {
+                            dgvPartsInfo.Focus();
+                            row.Cells[dataGridDataName.Name].Selected = true;
+                            return;
+                        }
+                    }
+                    #endregion
+
+                    #region 手配入力チェック
+                    if (row.Cells[dataGridLogistics.Name].Value == null)
+                    {
+                    }
+                    else
+                    {
+                        //非選択のときの選択した値取得
+                        txtVal = row.Cells[dataGridLogistics.Name].Value.ToString();
+                        DataGridViewComboBoxCell datagridComBo = (DataGridViewComboBoxCell)row.Cells[dataGridLogistics.Name];
+
+                        // Assumes the logistics combo has at least two items; indexing item 1
+                        // throws if it has fewer, and the exception surfaces as an error message
+                        // from the click handler. The value is not used afterwards.
+                        System.Data.DataRowView drv = (System.Data.DataRowView)datagridComBo.Items[1];
+                        // The cell holds the display text, so it is mapped back to the value
+                        // column (column 1) of the matching item before CheckCode; if no display
+                        // name matches, the display text itself is checked.
+                        foreach (System.Data.DataRowView tmpDrv in datagridComBo.Items)
+                        {
+                            string dispName = tmpDrv.Row.ItemArray[0].ToString();
+                            if (dispName.Equals(txtVal))
+                            {
+                                txtVal = tmpDrv.Row.ItemArray[1].ToString();
+                                break;
+                            }
+                        }
+
+                        bRet = CommonConstantClass.CheckCode(txtVal, "手配先");
+                        if (!bRet)
+                        {
+                            dgvPartsInfo.Focus();
+                            row.Cells[dataGridLogistics.Name].Selected = true;
+                            return;
+                        }
+                    }
+                    #endregion
+
+                    #region 備考入力チェック
+                    if (row.Cells[dataGridRemarks.Name].Value == null)
+                    {
+                    }
+                    else
+                    {
+                        txtVal = row.Cells[dataGridRemarks.Name].Value.ToString();
+                        bRet = CommonConstantClass.CheckCode(txtVal, "備考");
+                        if (!bRet)
+                        {
+                            dgvPartsInfo.Focus();
+                            row.Cells[dataGridRemarks.Name].Selected = true;
+                            return;
+                        }
+                    }
+                    #endregion
+                }
+                #endregion
+
+                #region cmbクライアントチェック
+                //cmbクライアントが未入力だったら
+                if (cmbClient.Text == "")
+                {
+                    string errorMessage = string.Format("得意先が入力されていません");
+                    MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                    return;
+                }
+                #endregion
+
+                #region cmb運営のチェック
+
+                // The staff list is fetched again rather than taken from the combo, so someone who
+                // has left since the form loaded is rejected here.
+                List<社員マスターTableDataSetType> staffDatas = new List<社員マスターTableDataSetType>();
+                foreach (StaffData data in StaffInfo.GetWithoutGoOffWorkDay())
+                {
+                    staffDatas.Add(data.Get社員());
+                }
+
+
+                // Despite its name this flag is true when the typed name was found. Matching is on
+                // the full name text, so a partial or differently spaced name fails.
+                bool notExistsFlag = false;
+                //入力された値が存在するものか成程度確認
+                for (int i = 0; i < staffDatas.Count; i++)
+                {
+                    if (cmbOperate.Text == staffDatas[i].氏名)
+                    {
+                        notExistsFlag = true;
+                        break;
+                    }
+                }
+                if (!notExistsFlag)
+                {
+                    string message = "入力された営業担当者は存在しません。";
+                    MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                    cmbOperate.Text = string.Empty;
+                    cmbOperate.Focus();
+                    return;
+                }
+                #endregion
+
+                DbAccesser dbAccess = new DbAccesser();
+                // Single quotes are doubled so an instruction number containing a quote stays
+                // inside the SQL string literal. IsProgramCheck has already rejected the quote
+                // character before this point.
+                string sql = "SELECT 業務id FROM 業務マスター WHERE 指示書no = '" + txtDrctvNo.Text.Replace("'", "''") + "'";
+
+                List<List<object>> updateData = dbAccess.SelectData(sql);
+                // Any matching row means the number is already in use. Overwriting needs two Yes
+                // answers, and both dialogs default to No or Cancel, so pressing Enter never
+                // overwrites.
+                if (updateData.Count != 0)
+                {
+                    string title = "保守アプリケーション";
+                    DialogResult dialogResult = MessageBox.Show("その指示書番号は既に使用されていますが、上書きして更新してもよろしいですか？", title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2);
+
+                    if (dialogResult == DialogResult.Yes)
+                    {
+                        string message = "本当に上書きを行ってもよろしいですか？";
+                        DialogResult resultForUpdate = MessageBox.Show(message, title, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2);
+
+                        switch (resultForUpdate)
+                        {
+                            case DialogResult.Yes:
+                                // Switches EntryMode out of new-entry mode before entryAllData, so
+                                // the save runs as an update of the existing instruction.
+                                EntryMode.setMode(false);
+                                break;
+                            case DialogResult.No:
+                                return;
+                            // A YesNo dialog can return only Yes or No, so this branch is reached
+                            // only if the buttons are changed.
+                            default:    //ここには落ちない筈。
+                                throw new Exception("再確認 Dialog にて意図しないメッセージを処理しました");
+                        }
+                    }
+
+                    if (dialogResult == DialogResult.No)
+                    {
+                        return;
+                    }
+
+                    if (dialogResult == DialogResult.Cancel)
+                    {
+                        return;
+                    }
+                }
+
+                #endregion
+
+                #region 登録処理の開始
+
+                //全データの登録処理
+                entryAllData();
+
+                //もし、時間の入力がなかったらnull処理
+                if (mskTxtDelTime.Text.Equals(DEFAULT_Time))
+                {
+                    mskTxtDelTime.Text = string.Empty;
+                }
+
+                string strMessage = string.Format("データ登録が完了しました");
+                MessageBox.Show(strMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
+                // Resets EntryMode to new-entry mode after each save, including an overwrite, so
+                // the next save starts again as a new entry.
+                EntryMode.setMode(false);
+                #endregion
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+
+        /// <summary>
+        /// Returns false and moves focus to the offending box on the first failing field; the
+        /// instruction number is checked before JobName. DataCheck returns true when a forbidden
+        /// character is present.
+        /// </summary>
+        private bool IsProgramCheck()
+        {
+            bool result = DataCheck.IsProgramCheck(txtDrctvNo.Text);
+            if (result)
+            {
+                string message = string.Format(@"指示書Noに以下の文字は使用できません。" + Environment.NewLine +
+                "・ &" + Environment.NewLine +
+                "・ ~" + Environment.NewLine +
+                "・ \"" + Environment.NewLine +
+                "・ '" + Environment.NewLine +
+                "・ >" + Environment.NewLine +
+                "・ <" + Environment.NewLine +
+                "・ /" + Environment.NewLine +
+                "・ :" + Environment.NewLine +
+                "・ *" + Environment.NewLine +
+                "・ ?" + Environment.NewLine +
+                "・ \\" + Environment.NewLine +
+                "・ |" + Environment.NewLine);
+                
+                MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                txtDrctvNo.Focus();
+                return false;
+            }
+
+            result = DataCheck.IsProgramCheck(txtJobName.Text);
+            if (result)
+            {
+                string message = string.Format(@"JobName に以下の文字は使用できません。" + Environment.NewLine +
+                "・ &" + Environment.NewLine +
+                "・ ~" + Environment.NewLine +
+                "・ \"" + Environment.NewLine +
+                "・ '" + Environment.NewLine +
+                "・ >" + Environment.NewLine +
+                "・ <" + Environment.NewLine +
+                "・ /" + Environment.NewLine +
+                "・ :" + Environment.NewLine +
+                "・ *" + Environment.NewLine +
+                "・ ?" + Environment.NewLine +
+                "・ \\" + Environment.NewLine +
+                "・ |" + Environment.NewLine);
+
+                MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+                txtJobName.Focus();
+                return false;
+            }
+
+            return true;
+        }
+        #endregion
+
+        #region クリアボタン
+        /// <summary>
+        /// クリアボタン実行
+        /// 画面内をクリアする
+        /// </summary>
+        private void btnClear_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                clearForm(ClearMode.ClearButton);
+                EntryMode.setMode(true);
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        #endregion
+
+        #region ClientCombo
+        /// <summary>
+        /// ClientCombo変更
+        /// SelectedIndexChanged時イベント
+        /// </summary>
+        private void cmbClient_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            try
+            {
+                CheckDataForcmbClient();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+
+        private void cmbClient_Validated(object sender, EventArgs e)
+        {
+        }
+
+        /// <summary>
+        /// Cancelling here keeps focus in the client combo until a listed client or empty-Id item
+        /// is entered.
+        /// </summary>
+        private void cmbClient_Validating(object sender, CancelEventArgs e)
+        {
+            try
+            {
+                bool existCheck = CheckDataForcmbClient();
+                if (!existCheck)
+                {
+                    e.Cancel = true;
+                    string message = "選択された得意先名は存在しません";
+                    MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1);
+                }
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        #endregion
+
+        /// <summary>
+        /// クライアント選択登録チェック
+        /// 
+        /// </summary>
+        private bool CheckDataForcmbClient()
+        {
+            bool CheckedflgForcmbClient = false;
+            #region cmbクライアント同一チェック
+            try
+            {
+                //検索対象値を取得
+                string refine = cmbClient.Text;
+                int? clientId = null;
+
+                // Returns early when the text equals the last client that was applied, so
+                // re-selecting or re-validating the same client does not rebuild the maker and
+                // contact lists and wipe what the user chose in them.
+                if (refine.Equals(cmbClientText))
+                {
+                    return true;
+                }
+
+                foreach (CommonControlsLib.Controls.CustomComboBoxItemType tmpItem in cmbClient.Items)
+                {
+                    if (refine.Equals(tmpItem.Name))
+                    {
+                        //IDが空文字の場合以外なら整数に変換
+                        if (!string.IsNullOrEmpty(tmpItem.Id))
+                        {
+                            // int.Parse throws on a non-numeric Id; the exception is rethrown to
+                            // the event handler, which shows it as a message.
+                            clientId = int.Parse(tmpItem.Id);
+                        }
+                        CheckedflgForcmbClient = true;
+                        break;
+                    }
+                }
+
+                if (!CheckedflgForcmbClient)
+                {
+                    return CheckedflgForcmbClient;
+                }
+                #region cmbクライアント以外のコントロールクリア
+
+                // Clearing happens only after the text is confirmed to be a listed client, so an
+                // unknown entry leaves the dependent combos as they were and Validating cancels
+                // the focus change instead.
+                ClearForClientControlFriend();
+
+                #endregion
+
+                // A listed item with an empty Id counts as valid but has no client to filter by;
+                // the remembered text is reset so the next real client is always applied in full.
+                if (!clientId.HasValue)
+                {
+                    cmbClientText = string.Empty;
+                    return true;
+                }
+
+                //選択された顧客に所属するメーカーが存在する前提でリストを作成し動的にメーカーCombo作成･更新
+                var uniqueMaker = makeUniqeMakerMaster(clientId.Value);
+
+                // The maker list is rebuilt from only the makers belonging to the chosen client,
+                // replacing the full list filled at load.
+                cmbMaker.Clear();
+                cmbMaker.Create(uniqueMaker.ToArray()); //データ作成
+                cmbMaker.ItemSelect();
+
+                #region cmbクライアント以外のコントロールクリア
+                cmbMakerUnit.Clear();
+                cmbMakerUnit.ItemSelect();
+                #endregion
+
+                List<顧客担当者マスターTableDataSetType> postedData;
+                // The contact list is narrowed to the chosen client; phone and email are cleared
+                // because they belonged to the previous contact.
+                postedData = postedData = CommonProcessLib.Process.ClientPersonInCharge.GetData(clientId.Value);
+
+                cmbctctPerson.Clear();
+                cmbctctPerson.Create(postedData.ToArray());
+                cmbctctPerson.ItemSelect();
+
+                txtTelNo.Text = string.Empty;
+                txtEmail.Text = string.Empty;
+
+                cmbClientText = refine;
+            }
+            catch (Exception ex)
+            {
+                throw ex;
+            }
+            #endregion
+            return CheckedflgForcmbClient;
+        }
+
+        /// <summary>
+        /// 顧客関連フリのコントロールクリア
+        /// </summary>
+        private void ClearForClientControlFriend()
+        {
+            try
+            {
+                #region cmbクライアント連動クリア
+                ClearForcmbMaker();
+                ClearForcmbMakerUnit();
+                cmbctctPerson.Clear();
+                cmbctctPerson.ItemSelect();
+                cmbctctPerson.Text = string.Empty;
+                txtTelNo.Text = string.Empty;
+                txtEmail.Text = string.Empty;
+                #endregion
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+
+        private void ClearForcmbMaker()
+        {
+            try
+            {
+                cmbMaker.Clear();
+                cmbMaker.ItemSelect();
+                cmbMaker.Text = string.Empty;
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        private void ClearForcmbMakerUnit()
+        {
+            try
+            {
+                cmbMakerUnit.Clear();
+                cmbMakerUnit.ItemSelect();
+                cmbMakerUnit.Text = string.Empty;
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        #region 営業マスター入力、担当者入力チェック
+
+        private void cmbOperate_Validating(object sender, CancelEventArgs e)
+        {
+        }
+        #endregion
+        #region メーカー変更時のクライアント検索
+        private void cmbMaker_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            try
+            {
+                ChangeDataForcmbMaker();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+        #endregion
+        private void cmbMaker_Validated(object sender, EventArgs e)
+        {
+            try
+            {
+                ChangeDataForcmbMaker();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
+            }
+        }
+
+
+        private void ChangeDataForcmbMaker()
+        {
+            try
+            {
+                //検索対象値を取得
+                string refine = cmbMaker.Text;
+                int? clientId = null;
+
+                // Same guard as the client combo: both SelectedIndexChanged and Validated call
+                // this, and without it the second call would clear the department list again.
+                if (refine.Equals(cmbMakerText))
+                {
+                    return;
+                }
+
+                // With no client selected there is nothing to look departments up by, so the
+                // department combo is cleared and left empty.
+                if (cmbClient.SelectedItem == null || string.IsNullOrEmpty(cmbClient.SelectedItem.Id))
+                {
+                    clientId = null;
+                }
+                else
+                {
+                    clientId = int.Parse(cmbClient.SelectedItem.Id);
+                }
+
+                #region cmb部署以外をクリア処理
+                // The department list always depends on the current maker, so it is cleared before
+                // any rebuild, including the case where no client is chosen.
+                ClearForcmbMakerUnit();
+                #endregion
+
+                //顧客未選択又は顧客が選択されていなかったら
+                if (!clientId.HasValue)
+                {
+                    return;
+                }
+
+                //選択された顧客に所属するメーカーが存在する前提でリストを作成し動的にメーカーCombo作成･更新
+                var uniqueMakerName = CommonProcessLib.Process.Manufacturer.GetNameData(clientId.Value, cmbMaker.Text);
+
+                cmbMakerUnit.Create(uniqueMakerName.ToArray()); //データ作成
+                // cmbMakerText is updated only after a successful rebuild; when no client is
+                // selected it stays unchanged, so the same maker text is processed again once a
+                // client is chosen.
+                cmbMakerText = refine;
+            }
+            catch (Exception ex)
+            {
+                throw ex;
+            }
+        }
+    }
+}
