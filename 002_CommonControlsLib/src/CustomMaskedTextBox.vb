@@ -119,6 +119,23 @@ Namespace Controls
 
         End Sub
 
+        ''' <summary>Text を ValidatingType に変換した値を返します。変換できない時は Nothing を返します。</summary>
+        ''' <remarks>Mono の MaskedTextBox.ValidateText は未実装(NotImplementedException)のため、その時は ValidatingType の TypeConverter で変換します。</remarks>
+        Public Shadows Function ValidateText() As Object
+            Try
+                Return MyBase.ValidateText()
+            Catch ex As NotImplementedException
+                If ValidatingType Is Nothing Then
+                    Return Nothing
+                End If
+                Try
+                    Return System.ComponentModel.TypeDescriptor.GetConverter(ValidatingType).ConvertFromString(Text)
+                Catch
+                    Return Nothing
+                End Try
+            End Try
+        End Function
+
 #End Region
 
     End Class
@@ -393,7 +410,7 @@ Namespace Controls
 
                         If _CurrentLength_InMultiByte > Me.MaxLength Then
 
-                            Me.Text = System.Text.Encoding.Default.GetString(_Encoding.GetBytes(Me.Text), 0, Me.MaxLength)
+                            Me.Text = _Encoding.GetString(_Encoding.GetBytes(Me.Text), 0, Me.MaxLength)
 
                         End If
                     End If
@@ -915,10 +932,11 @@ Namespace Controls
             ' Only characters left of the first "." are grouped, counting three from the right. No
             ' comma is put before the first character or straight after a "-". "1234567.89"
             ' becomes "1,234,567.89" and "-1234" becomes "-1,234".
+            ' Commas already in the text are not counted and not doubled, so "1,234" stays.
             For j As Integer = i To 0 Step -1
                 If j < float Or float = -1 Then
 
-                    If Not "," = _str.Chars(i) Then
+                    If Not "," = _str.Chars(j) Then
                         count = count + 1
                     End If
 
@@ -926,7 +944,7 @@ Namespace Controls
                         '最左数字の場合カンマは付けない処理
                         If Not j = 0 And Not j - 1 = minus Then
 
-                            _str = _str.Insert(j, ",")
+                            If Not "," = _str.Chars(j - 1) Then _str = _str.Insert(j, ",")
                             i = _str.Length - 1
 
                             count = 0

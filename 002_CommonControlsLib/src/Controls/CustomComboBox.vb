@@ -263,7 +263,7 @@ Public Class CustomComboBox
     ''' <summary></summary>
     ''' <param name="aTargetId">対象の要素のidの値</param>
     ''' <remarks></remarks>
-    Overridable Sub ItemSelect(ByVal aTargetId As String)
+    Overridable Sub ItemSelect(Optional ByVal aTargetId As String = Nothing)
         ' Selects the first item whose Id equals aTargetId, using an ordinal, case-sensitive
         ' match. A Nothing target matches the empty entry. If no item matches, the current
         ' selection is left unchanged.
