@@ -1,6 +1,5 @@
 using System;
 
-using QUAVAVEX.Global.Const;
 
 namespace CommonProcessLib.ExcelOutput
 {

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 
 using CommonClassLib.Globals;
+using Globals = CommonClassLib.Globals;
 using CommonClassLib.Accessor.Db.Tables.PostgreSQL;
 using CommonClassLib.Types.Db.Tables.PostgreSQL;
 

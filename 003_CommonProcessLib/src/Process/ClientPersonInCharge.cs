@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using CommonClassLib.Accessor.Db.Tables.PostgreSQL;
 using CommonClassLib.Types.Db.Tables.PostgreSQL;
 using CommonClassLib.Globals;
+using Globals = CommonClassLib.Globals;
 
 using CommonProcessLib.Types;
 using CommonClassLib.Db;
@@ -30,7 +31,7 @@ namespace CommonProcessLib.Process
 			{
 				// Uses its own DBAccess built from InitParam instead of the shared accessor
 				// connection, so it does not disturb a connection the caller may hold open.
-				da = new DBAccess(Globals.InitParam);
+				da = new DBAccess();
 				da.Connect();
 				// Rows come back sorted by name in ascending order.
 				data = da.Select顧客担当者マスターFor氏名昇順(顧客ID);
@@ -135,7 +136,7 @@ namespace CommonProcessLib.Process
 
 			try
 			{
-				da = new DBAccess(Globals.InitParam);
+				da = new DBAccess();
 				da.Connect();
 				datas = da.Select顧客担当者マスターFor氏名昇順();
 			}

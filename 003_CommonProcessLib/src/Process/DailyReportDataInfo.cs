@@ -1,11 +1,11 @@
 using System;
 using System.Collections.Generic;
 
-using Accessor = CommonClassLib.Accessor.Db.Tables.PostgreSQL;
-using Types = CommonClassLib.Types.Db.Tables.PostgreSQL;
 
 namespace CommonProcessLib.Process
 {
+    using Accessor = CommonClassLib.Accessor.Db.Tables.PostgreSQL;
+    using Types = CommonClassLib.Types.Db.Tables.PostgreSQL;
     /// <summary>
     /// 日報データテーブル情報を操作するクラス
     /// </summary>

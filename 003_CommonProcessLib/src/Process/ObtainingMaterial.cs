@@ -1,12 +1,12 @@
 using System;
 using System.Collections.Generic;
 
-using Accessor = CommonClassLib.Accessor.Db.Tables.PostgreSQL;
-using Types = CommonClassLib.Types.Db.Tables.PostgreSQL;
 
 
 namespace CommonProcessLib.Process
 {
+    using Accessor = CommonClassLib.Accessor.Db.Tables.PostgreSQL;
+    using Types = CommonClassLib.Types.Db.Tables.PostgreSQL;
     /// <summary>
     /// 入手資料を操作するクラス
     /// </summary>

@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using CommonClassLib.Accessor.Db.Tables.PostgreSQL;
 using CommonClassLib.Types.Db.Tables.PostgreSQL;
 using CommonClassLib.Globals;
+using Globals = CommonClassLib.Globals;
 
 namespace CommonProcessLib.Process
 {

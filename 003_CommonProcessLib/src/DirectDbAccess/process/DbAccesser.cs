@@ -85,6 +85,7 @@ namespace CommonProcessLib.DirectDbAccess.process
             while (reader.Read())
             {
             }
+            reader.Close();
         }// End of Sub UpdateData2
 
         public List<List<object>> SelectData(string sql)
@@ -187,6 +188,7 @@ namespace CommonProcessLib.DirectDbAccess.process
                     }
                     dataList.Add(list);
                 }
+                reader.Close();
             }
             catch (Exception ex)
             {
@@ -229,6 +231,7 @@ namespace CommonProcessLib.DirectDbAccess.process
 
                     // Commit is reached only if the whole statement ran; an exception leaves the
                     // using block, which rolls back.
+                    reader.Close();
                     tran.Commit();
                 }
             }
@@ -259,7 +262,7 @@ namespace CommonProcessLib.DirectDbAccess.process
             this.db = CommonClassLib.Globals.InitParam.Postgres.DbName;
             // The encoding is fixed; only the host, port, user, password and database name come
             // from the initial settings.
-            this.encoding = "UNICODE";
+            this.encoding = "UTF8";
 
         }
     }
