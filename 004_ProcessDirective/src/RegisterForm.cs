@@ -71,6 +71,24 @@ namespace ProcessDirective
         
         private string TargetPath = string.Empty;
 
+        /// <summary>ロード完了フラグ</summary>
+        private bool initFlag = false;
+
+        /// <summary>登録する顧客ID</summary>
+        private int CUST_ID = 0;
+
+        /// <summary>登録する顧客担当者ID</summary>
+        private int CIP_ID = 0;
+
+        /// <summary>最後に反映した得意先名</summary>
+        private string cmbClientText = string.Empty;
+
+        /// <summary>最後に反映したメーカー名</summary>
+        private string cmbMakerText = string.Empty;
+
+        /// <summary>出荷予定時刻が未入力のときの表示</summary>
+        private const string DEFAULT_Time = "  :";
+
         public RegisterForm()
         {
             InitializeComponent();
@@ -896,5 +914,238 @@ namespace ProcessDirective
                 throw ex;
             }
         }
+
+        #region 初期化処理
+        /// <summary>
+        /// パーツ情報の初期表示用配列を作成する
+        /// </summary>
+        private void initHalvelControl()
+        {
+            for (int i = 0; i < partsTexts.Length; i++)
+            {
+                partsTexts[i] = new TextBox();
+                picBoxs[i] = new PictureBox();
+                picButtons[i] = new Button();
+                delButtons[i] = new Button();
+                invisiblLabels[i] = new Label();
+                invisiblLabels[i].Visible = false;
+                invisiblEntryLabels[i] = new Label();
+                invisiblEntryLabels[i].Visible = false;
+            }
+        }
+
+        /// <summary>
+        /// 最新指示書noの次の番号を取得する
+        /// 末尾の数字を桁数を保ったまま1つ進める
+        /// </summary>
+        /// <returns>次の指示書no(指示書が無い、または末尾が数字でないときは空文字)</returns>
+        private string getNewestDirectionNo()
+        {
+            List<業務マスターTableDataSetType> newest = OperationMaster.GetNewDirectionNoDatas();
+            if (newest.Count == 0)
+            {
+                return string.Empty;
+            }
+
+            System.Text.RegularExpressions.Match match = System.Text.RegularExpressions.Regex.Match(newest[0].指示書No ?? string.Empty, @"^(.*?)([0-9]+)$");
+            if (!match.Success)
+            {
+                return string.Empty;
+            }
+            string digits = match.Groups[2].Value;
+            return match.Groups[1].Value + (decimal.Parse(digits) + 1).ToString().PadLeft(digits.Length, '0');
+        }
+
+        /// <summary>
+        /// 顧客のメーカー一覧(メーカー名ごとに1件)を作成する
+        /// </summary>
+        /// <param name="顧客ID">顧客ID</param>
+        /// <returns>メーカー一覧</returns>
+        private List<メーカーマスターTableDataSetType> makeUniqeMakerMaster(int 顧客ID)
+        {
+            return Manufacturer.GetData(顧客ID).GroupBy(data => data.メーカー名).Select(group => group.First()).ToList();
+        }
+
+        /// <summary>
+        /// パーツ情報グリッドを初期化する
+        /// 手配先リストは列0が表示名(セルの値)、列1が登録する値(手配先ID)
+        /// </summary>
+        /// <param name="rowCount">用意する空行の数</param>
+        private void setInitGrid(int rowCount)
+        {
+            DataTable logistics = new DataTable();
+            logistics.Columns.Add("手配先名");
+            logistics.Columns.Add("手配先ID");
+            foreach (手配先マスターTableDataSetType data in ArrangementsAhead.GetDatas())
+            {
+                logistics.Rows.Add(data.手配先名, data.手配先ID);
+            }
+            dataGridLogistics.DataSource = logistics;
+            dataGridLogistics.DisplayMember = "手配先名";
+            dataGridLogistics.ValueMember = "手配先名";
+
+            dgvPartsInfo.Rows.Clear();
+            if (rowCount > 0)
+            {
+                dgvPartsInfo.Rows.Add(rowCount);
+            }
+        }
+        #endregion
+
+        #region 画面クリア
+        /// <summary>
+        /// 画面をクリアし新規入力の状態にする
+        /// 得意先を空にするとメーカー・部署・担当者のリストが空になるため、全件で作り直す
+        /// </summary>
+        /// <param name="mode">クリアの契機</param>
+        private void clearForm(ClearMode mode)
+        {
+            txtDrctvNo.Text = string.Empty;
+            txtJobName.Text = string.Empty;
+            txtOtherInfo.Text = string.Empty;
+            mskTxtDelTime.Text = string.Empty;
+            // 受注日を先に設定し、納入日が受注日より前にならないようにする
+            dtpOrderDay.Value = DateTime.Now;
+            dtpDeliveryDay.Value = DateTime.Now;
+
+            cmbClient.ItemSelect();
+            cmbClient.Text = string.Empty;
+            // 入力しただけの得意先・メーカーでは選択変更が起きないため、前回の値もここで消す
+            cmbClientText = string.Empty;
+            cmbMakerText = string.Empty;
+            cmbMaker.Create(Manufacturer.GetDatas().ToArray());
+            cmbMakerUnit.Create(Manufacturer.GetBushoData().ToArray());
+            cmbctctPerson.Create(ClientPersonInCharge.GetDatas().ToArray());
+            txtTelNo.Text = string.Empty;
+            txtEmail.Text = string.Empty;
+
+            foreach (CommonControlsLib.Controls.CustomComboBox cmb in new[] { cmbHowToDelivery, cmbPrcInfo, cmbPrcInfo2, cmbPrcInfo3, cmbPrcInfo4, cmbPrcInfo5, cmbGotData1, cmbGotData2, cmbGotData3, cmbGotData4, cmbOperate })
+            {
+                cmb.ItemSelect();
+                cmb.Text = string.Empty;
+            }
+
+            setInitGrid(0);
+            txtNewDirectiveNo.Text = getNewestDirectionNo().ToString();
+        }
+        #endregion
+
+        #region 登録処理
+        /// <summary>
+        /// 画面の指示書を1トランザクションで登録する
+        /// 業務マスターに1行、入力されたパーツ情報の行を業務詳細マスターに登録する
+        /// 更新モードでは同じ指示書noの業務・業務詳細を削除してから登録し直す
+        /// </summary>
+        private void entryAllData()
+        {
+            string drctvNo = txtDrctvNo.Text;
+            string clientId = getComboId(cmbClient);
+            string cipId = getComboId(cmbctctPerson);
+            string staffId = getComboId(cmbOperate);
+            CUST_ID = clientId == null ? 0 : int.Parse(clientId);
+            CIP_ID = cipId == null ? 0 : int.Parse(cipId);
+
+            業務マスターTableDataSetType header = new 業務マスターTableDataSetType();
+            header.指示書No = drctvNo;
+            header.ジョブ名 = txtJobName.Text;
+            header.備考 = txtOtherInfo.Text;
+            header.受注日 = dtpOrderDay.Value.Value.Date;
+            //納入日
+            header.納期 = dtpDeliveryDay.Value.Value.Date;
+            //時間の入力がなかったらnull
+            if (!mskTxtDelTime.Text.Equals(DEFAULT_Time))
+            {
+                header.出荷予定時刻 = ((DateTime)mskTxtDelTime.ValidateText()).TimeOfDay;
+            }
+            header.顧客ID = CUST_ID;
+            header.担当者ID = CIP_ID == 0 ? (int?)null : CIP_ID;
+            header.メーカー名 = cmbMaker.Text;
+            header.部署名 = cmbMakerUnit.Text;
+            header.納入方法ID = getComboId(cmbHowToDelivery);
+            header.工程概要ID1 = getComboId(cmbPrcInfo);
+            header.工程概要ID2 = getComboId(cmbPrcInfo2);
+            header.工程概要ID3 = getComboId(cmbPrcInfo3);
+            header.工程概要ID4 = getComboId(cmbPrcInfo4);
+            header.工程概要ID5 = getComboId(cmbPrcInfo5);
+            header.入手資料ID1 = getComboId(cmbGotData1);
+            header.入手資料ID2 = getComboId(cmbGotData2);
+            header.入手資料ID3 = getComboId(cmbGotData3);
+            header.入手資料ID4 = getComboId(cmbGotData4);
+            header.営業担当者 = staffId == null ? (int?)null : int.Parse(staffId);
+
+            //パーツ情報(何か入力された行)
+            List<業務詳細マスターTableDataSetType> details = new List<業務詳細マスターTableDataSetType>();
+            DataTable logistics = (DataTable)dataGridLogistics.DataSource;
+            foreach (DataGridViewRow row in dgvPartsInfo.Rows)
+            {
+                string partsName = Convert.ToString(row.Cells[dataGridPartsName.Name].Value);
+                string dataName = Convert.ToString(row.Cells[dataGridDataName.Name].Value);
+                string logisticsName = Convert.ToString(row.Cells[dataGridLogistics.Name].Value);
+                string remarks = Convert.ToString(row.Cells[dataGridRemarks.Name].Value);
+                if (partsName == "" && dataName == "" && logisticsName == "" && remarks == "")
+                {
+                    continue;
+                }
+
+                業務詳細マスターTableDataSetType detail = new 業務詳細マスターTableDataSetType();
+                detail.順番 = details.Count + 1;
+                detail.部品名称 = partsName;
+                detail.データ名 = dataName;
+                // 手配先は表示名(列0)から登録する値(列1)にする
+                DataRow logisticsRow = logistics.Rows.Cast<DataRow>().FirstOrDefault(r => r[0].ToString() == logisticsName);
+                detail.手配先ID = logisticsRow == null ? null : logisticsRow[1].ToString();
+                detail.備考 = remarks;
+                details.Add(detail);
+            }
+
+            // 置き換える行は共有接続を開く前に取得する(OperationMaster は自分で接続・切断する)
+            List<業務マスターTableDataSetType> oldDatas = EntryMode.IsNew ? new List<業務マスターTableDataSetType>() : OperationMaster.GetDatasBy(drctvNo);
+
+            CommonClassLib.Globals.Accessor.Db.PostgreSQL.Connect();
+            CommonClassLib.Globals.Accessor.Db.PostgreSQL.Transaction().Begin();
+            try
+            {
+                foreach (業務マスターTableDataSetType oldData in oldDatas)
+                {
+                    WorkDetailMasterInfo.DeleteData(oldData.業務ID.Value);
+                    BusinessDataInfo.DeleteData(oldData.業務ID.Value);
+                }
+
+                BusinessDataInfo.InsertData(header);
+                int 業務ID = BusinessDataInfo._GetData(drctvNo).業務ID.Value;
+                foreach (業務詳細マスターTableDataSetType detail in details)
+                {
+                    detail.業務ID = 業務ID;
+                    WorkDetailMasterInfo.InsertData(detail);
+                }
+                CommonClassLib.Globals.Accessor.Db.PostgreSQL.Transaction().Commit();
+            }
+            catch (Exception)
+            {
+                CommonClassLib.Globals.Accessor.Db.PostgreSQL.Transaction().Rollback();
+                throw;
+            }
+            finally
+            {
+                CommonClassLib.Globals.Accessor.Db.PostgreSQL.Disconnect();
+            }
+        }
+
+        /// <summary>
+        /// コンボの入力文字列に一致する項目のIDを取得する
+        /// </summary>
+        /// <returns>項目のID(一致する項目が無い、または空のときは null)</returns>
+        private string getComboId(CommonControlsLib.Controls.CustomComboBox cmb)
+        {
+            foreach (CommonControlsLib.Controls.CustomComboBoxItemType item in cmb.Items)
+            {
+                if (item.Id != null && item.Name == cmb.Text)
+                {
+                    return item.Id;
+                }
+            }
+            return null;
+        }
+        #endregion
     }
 }
