@@ -5,12 +5,9 @@ using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using CommonClassLib.Contrl;
 using CommonClassLib.Db;
-using CommonClassLib.Process;
 using CommonClassLib.Types;
 using CommonClassLib.Types.Db.Tables.PostgreSQL;
-using CommonClassLib.utility;
 using CommonControlsLib.Controls;
 using CommonProcessLib;
 using CommonProcessLib.Process;
@@ -18,9 +15,6 @@ using DatType.MasterCustomerReg;
 using DatType.MasterMoreRev;
 using DatType.SalesRev;
 using DatType.SalesTerms;
-using HolidayProcess;
-using MasutaMentenansu.util;
-using MasutaMentenansu;
 
 namespace SalesInput
 {
@@ -190,7 +184,7 @@ namespace SalesInput
                 // A new snapshot is created on every call, so earlier loads do not carry over.
                 _instructionsNumberData = new InstructionsNumberData();
 
-                dba = new DBAccess(CommonClassLib.Globals.InitParam);
+                dba = new DBAccess();
 
                 dba.Connect();
 
@@ -889,7 +883,7 @@ namespace SalesInput
                 // The first entry is the default until a slip's representative is selected.
                 cmb_Sales.SelectedIndex = 0;
 
-                dba = new DBAccess(CommonClassLib.Globals.InitParam);
+                dba = new DBAccess();
 
                 dba.Connect();
 
@@ -958,5 +952,532 @@ namespace SalesInput
                 }
             }
         }
+
+        #region 見積
+
+        /// <summary>
+        /// 指示書番号ごとに、業務マスターの見積データ(売上連絡用メモ、見積番号、見積書1no～4no)の行を取得する
+        /// </summary>
+        /// <param name="dba">接続済みのDBAccess</param>
+        /// <param name="keys">指示書番号</param>
+        /// <returns>全指示書番号の行(無ければ空のリスト)</returns>
+        private List<DataRow> get見積データ関係For指示書番号(DBAccess dba, string[] keys)
+        {
+            List<DataRow> rows = new List<DataRow>();
+
+            foreach (string key in keys)
+            {
+                foreach (DataRow row in dba.Select業務マスターFor指示書no(key))
+                {
+                    rows.Add(row);
+                }
+            }
+
+            return rows;
+        }
+
+        /// <summary>
+        /// 行の列の見積番号が空でなければ、積み上げた文字列にカンマ区切りで加える
+        /// </summary>
+        /// <param name="row">業務マスターの行</param>
+        /// <param name="columnName">見積番号の列名</param>
+        /// <param name="accumulated">これまでの見積番号</param>
+        /// <returns>加えた後の見積番号</returns>
+        private string setDataRowData(DataRow row, string columnName, string accumulated)
+        {
+            string value = row[columnName].ToString();
+
+            if (string.IsNullOrEmpty(value))
+            {
+                return accumulated;
+            }
+
+            return string.IsNullOrEmpty(accumulated) ? value : accumulated + "," + value;
+        }
+
+        #endregion 見積
+
+        #region グリッドのメニュー
+
+        /// <summary>
+        /// グリッドの右クリックメニューを使えるようにする(コピーの控えを空で作る)
+        /// </summary>
+        private void setGridmenu()
+        {
+            _copyBuffer = new List<SalesInputData>();
+        }
+
+        /// <summary>
+        /// メニューを開いた時、行が選ばれていればコピー、控えがあれば貼り付けを使えるようにする
+        /// </summary>
+        private void cms_gridMenu_Opened(object sender, EventArgs e)
+        {
+            cms_gridMenu.Items[0].Enabled = grid.SelectedRows.Count > 0;
+            cms_gridMenu.Items[1].Enabled = _copyBuffer.Count > 0;
+        }
+
+        /// <summary>
+        /// 選ばれた明細行を上から順に控える
+        /// </summary>
+        private void DailyReportDataGridViewControl_CopyClick(object sender, EventArgs e)
+        {
+            try
+            {
+                _copyBuffer.Clear();
+
+                foreach (DataGridViewRow row in grid.SelectedRows.Cast<DataGridViewRow>().OrderBy(r => r.Index))
+                {
+                    _copyBuffer.Add(((SalesInputData)row.Tag).DeepCopy());
+                }
+            }
+            catch (Exception f)
+            {
+                MessageBox.Show(f.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+        }
+
+        /// <summary>
+        /// 控えた明細を、この伝票の新しい明細(詳細番号は続き番号)として伝票とグリッドの最後に加える
+        /// </summary>
+        private void DailyReportDataGridViewControl_PasteClick(object sender, EventArgs e)
+        {
+            try
+            {
+                foreach (SalesInputData data in _copyBuffer)
+                {
+                    SalesInputData line = data.DeepCopy();
+
+                    line.SlipNum = _SlipNum;
+                    line.MoreNum = _SalesListDatas.Count == 0 ? 1 : _SalesListDatas.Max(d => d.MoreNum) + 1;
+
+                    _SalesListDatas.Add(line);
+
+                    setGridData(line);
+                }
+
+                setUnitPrice();
+            }
+            catch (Exception f)
+            {
+                MessageBox.Show(f.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+        }
+
+        #endregion グリッドのメニュー
+
+        #region 明細
+
+        /// <summary>
+        /// 詳細内容が数字でない(自由記述の)明細の売上項目id。売上項目マスターの「その他」の行
+        /// </summary>
+        private const int OtherCode = 999;
+
+        /// <summary>
+        /// 単位の区分コードと名称
+        /// </summary>
+        private Dictionary<int, string> _UnitNames = new Dictionary<int, string>();
+
+        /// <summary>
+        /// 売上項目マスターを_DetailDatasに読み(売上項目idを主キーに)、詳細内容と単位の選択肢を作る。
+        /// 選択肢は名称で持つ(Monoのコンボ列はValueMemberから表示名を引かないため)
+        /// </summary>
+        private void SetGridMember()
+        {
+            DBAccess dba = null;
+
+            try
+            {
+                dba = new DBAccess();
+
+                dba.Connect();
+
+                // 詳細内容
+                _DetailDatas = dba.Select売上項目マスター();
+
+                if (_DetailDatas.Count > 0)
+                {
+                    DataTable details = _DetailDatas[0].Table;
+
+                    details.PrimaryKey = new DataColumn[] { details.Columns["売上項目id"] };
+                }
+
+                foreach (DataRow r in _DetailDatas)
+                {
+                    clm_Detail.Items.Add(r["工程詳細名"].ToString());
+                }
+
+                // 単位
+                foreach (DataRow r in dba.Select区分マスターFor区分id(CommonConstantClass.区分コード_単位))
+                {
+                    _UnitNames[(int)r["区分コード"]] = r["名称"].ToString();
+
+                    clm_Unit.Items.Add(r["名称"].ToString());
+                }
+            }
+            finally
+            {
+                if (dba != null)
+                {
+                    dba.Disconnect();
+                }
+            }
+        }
+
+        /// <summary>
+        /// 明細を1行グリッドに加える。単価と金額はsetUnitPriceで入る
+        /// </summary>
+        /// <param name="data">明細</param>
+        private void setGridData(SalesInputData data)
+        {
+            DataGridViewRow row = grid.Rows[grid.Rows.Add()];
+
+            // The row keeps its line, so copy and the price pass read the line itself.
+            row.Tag = data;
+
+            row.Cells[clm_InstructionsNumber.Index].Value = data.InstructionsNo;
+
+            // Load has put the item's 工程詳細名 into the line, free-text lines through OtherCode.
+            if (!string.IsNullOrEmpty(data.MoreContent))
+            {
+                row.Cells[clm_Detail.Index].Value = data.ProcessMoreName;
+            }
+
+            row.Cells[clm_ModelName.Index].Value = data.ModelName;
+
+            row.Cells[clm_Quantity.Index].Value = data.Quantity;
+
+            // A line without a unit (0) leaves the cell empty.
+            if (_UnitNames.ContainsKey(data.Unit))
+            {
+                row.Cells[clm_Unit.Index].Value = _UnitNames[data.Unit];
+            }
+
+            row.Cells[clm_Remarks.Index].Value = data.Remarks;
+        }
+
+        #endregion 明細
+
+        #region 消費税・金額
+
+        /// <summary>
+        /// 伝票日付(空なら今日)に適用される消費税率を_consumptionTaxTableDataに読む。無ければnull
+        /// </summary>
+        private void getConsumptionTaxTableData()
+        {
+            DBAccess dba = null;
+
+            try
+            {
+                dba = new DBAccess();
+
+                dba.Connect();
+
+                DataRowCollection rows = dba.Select消費税テーブルFor日付(dtp_DocumentDate.Value ?? DateTime.Today);
+
+                _consumptionTaxTableData = null;
+
+                if (rows.Count > 0)
+                {
+                    _consumptionTaxTableData = new ConsumptionTaxTableData();
+                    _consumptionTaxTableData.StartDate = (DateTime)rows[0]["適用開始日"];
+                    _consumptionTaxTableData.Rate = Convert.ToDouble(rows[0]["税率"]);
+                }
+            }
+            finally
+            {
+                if (dba != null)
+                {
+                    dba.Disconnect();
+                }
+            }
+        }
+
+        /// <summary>
+        /// 選ばれている区分コード(未選択は0)
+        /// </summary>
+        private int getSelectedCode(CustomComboBox comboBox)
+        {
+            int code = 0;
+
+            if (comboBox.SelectedItem != null)
+            {
+                int.TryParse(comboBox.SelectedItem.Id, out code);
+            }
+
+            return code;
+        }
+
+        /// <summary>
+        /// 単価列の見出しを課税方法に合わせる(税込は税込み単価)
+        /// </summary>
+        private void checkTaxationMethod()
+        {
+            if (getSelectedCode(cmb_TaxationMethod) == CommonConstantClass.税込コード)
+            {
+                clm_UnitPrice.HeaderText = "税込み単価";
+            }
+            else
+            {
+                clm_UnitPrice.HeaderText = "単価";
+            }
+        }
+
+        /// <summary>
+        /// 非課税の伝票では税区分を使わないため、選べないようにする
+        /// </summary>
+        private void checkTaxExemption()
+        {
+            cmb_TaxCategory.Enabled = getSelectedCode(cmb_TaxationMethod) != CommonConstantClass.非課税コード;
+        }
+
+        /// <summary>
+        /// 通貨と課税方法で各明細の単価(円: 単価、税込は税込み単価、ドル: ドル単価)と金額を入れ、
+        /// 合計から値引を引いた合計金額と消費税を、税区分ごとに請求先の端数で丸めて表示する
+        /// </summary>
+        private void setUnitPrice()
+        {
+            bool isDollar = rbn_Dol.Checked;
+
+            int taxationMethod = getSelectedCode(cmb_TaxationMethod);
+
+            int taxCategory = getSelectedCode(cmb_TaxCategory);
+
+            // 端数は請求先の顧客マスターのもの。請求先が無い、または未設定なら切り捨て
+            int fraction = (int)CommonConstantClass.端数処理.切り捨て;
+
+            if (_MasterCustomerRegData != null && _MasterCustomerRegData.Fraction.HasValue)
+            {
+                fraction = _MasterCustomerRegData.Fraction.Value;
+            }
+
+            // 非課税、または税率が無ければ消費税は0
+            double rate = 0;
+
+            if (_consumptionTaxTableData != null && taxationMethod != CommonConstantClass.非課税コード)
+            {
+                rate = _consumptionTaxTableData.Rate;
+            }
+
+            // 税込の金額は税を含むので、含まれる税を取り出す
+            Func<double, double> taxOf = amount => taxationMethod == CommonConstantClass.税込コード
+                ? amount * rate / (100 + rate)
+                : amount * rate / 100;
+
+            double total = 0;
+
+            double tax = 0;
+
+            foreach (DataGridViewRow row in grid.Rows)
+            {
+                SalesInputData data = (SalesInputData)row.Tag;
+
+                double price = isDollar ? data.UnitPriceDol
+                    : taxationMethod == CommonConstantClass.税込コード ? data.UnitPriceTax : data.UnitPrice;
+
+                double amount = getRounded(price * data.Quantity, isDollar, fraction);
+
+                row.Cells[clm_UnitPrice.Index].Value = price;
+
+                row.Cells[clm_Amount.Index].Value = amount;
+
+                total += amount;
+
+                if (taxCategory == (int)CommonConstantClass.税区分.明細ごと)
+                {
+                    tax += getRounded(taxOf(amount), isDollar, fraction);
+                }
+            }
+
+            double discount;
+
+            double.TryParse(tbx_Discount.Text, System.Globalization.NumberStyles.Number, null, out discount);
+
+            total -= discount;
+
+            if (taxCategory == (int)CommonConstantClass.税区分.明細ごと)
+            {
+                tax -= getRounded(taxOf(discount), isDollar, fraction);
+            }
+            else if (taxCategory == (int)CommonConstantClass.税区分.伝票ごと)
+            {
+                tax = getRounded(taxOf(total), isDollar, fraction);
+            }
+            else
+            {
+                // 締め時一括は請求の締めでまとめて計算するため、伝票では0
+                tax = 0;
+            }
+
+            if (isDollar)
+            {
+                clm_UnitPrice.HeaderText = "ドル単価";
+            }
+            else
+            {
+                checkTaxationMethod();
+            }
+
+            string format = isDollar ? "#,0.00" : "#,0";
+
+            tbx_TotalAmount.Text = total.ToString(format);
+
+            tbx_TotalTax.Text = tax.ToString(format);
+        }
+
+        /// <summary>
+        /// 端数処理で丸める。円は1円、ドルは1セント単位
+        /// </summary>
+        private double getRounded(double value, bool isDollar, int fraction)
+        {
+            double unit = isDollar ? 100 : 1;
+
+            // Rounding to 6 places first keeps float noise (e.g. 99.999999) out of floor and ceiling.
+            return CommonConstantClass.getFraction(Math.Round(value * unit, 6), fraction) / unit;
+        }
+
+        #endregion 消費税・金額
+
+        #region 請求
+
+        /// <summary>
+        /// 顧客の請求先をcmb_Billingに入れる(Idは請求先no、先頭は空白で、空白を選んでおく)
+        /// </summary>
+        /// <param name="customerId">顧客ID</param>
+        private void setBillingData(int customerId)
+        {
+            DBAccess dba = null;
+
+            try
+            {
+                dba = new DBAccess();
+
+                dba.Connect();
+
+                cmb_Billing.Items.Clear();
+
+                CustomComboBoxItemType c = new CustomComboBoxItemType(CommonProcessLib.CommonConstantClass._BlankCode, CommonProcessLib.CommonConstantClass._BlankName);
+                c._Code = CommonProcessLib.CommonConstantClass._BlankCode;
+                cmb_Billing.Items.Add(c);
+
+                foreach (DataRow r in dba.Select請求先マスターFor顧客id(customerId))
+                {
+                    cmb_Billing.Items.Add(new CustomComboBoxItemType(r["請求先no"].ToString(), r["会社名"].ToString()));
+                }
+
+                cmb_Billing.SelectedIndex = 0;
+            }
+            finally
+            {
+                if (dba != null)
+                {
+                    dba.Disconnect();
+                }
+            }
+        }
+
+        /// <summary>
+        /// 請求先と、請求先となる顧客の顧客マスターを読む(_billingMasterData、_MasterCustomerRegData)
+        /// </summary>
+        /// <param name="billingNo">請求先no</param>
+        private void getBillingData(int billingNo)
+        {
+            DBAccess dba = null;
+
+            try
+            {
+                dba = new DBAccess();
+
+                dba.Connect();
+
+                DataRow r = dba.Select請求先マスターFor請求先no(billingNo)[0];
+
+                _billingMasterData = new BillingMasterData();
+                _billingMasterData.BillingNo = (int)r["請求先no"];
+                _billingMasterData.CustomerID = (int)r["顧客id"];
+                _billingMasterData.BillingCustomerID = (int)r["請求先顧客id"];
+
+                _MasterCustomerRegData = new MasterCustomerRegData();
+                _MasterCustomerRegData.CustomerID = _billingMasterData.BillingCustomerID;
+                _MasterCustomerRegData.CustomerCode = r["得意先コード"].ToString();
+                _MasterCustomerRegData.CustomerName = r["会社名"].ToString();
+                _MasterCustomerRegData.CutoffDate1 = r["締日1"] as int?;
+                _MasterCustomerRegData.CutoffDate2 = r["締日2"] as int?;
+                _MasterCustomerRegData.DateRecoveryMonths = r["請求回収月"] as int?;
+                _MasterCustomerRegData.DateRecoveryDay = r["請求回収日"] as int?;
+                _MasterCustomerRegData.Fraction = r["端数"] as int?;
+            }
+            finally
+            {
+                if (dba != null)
+                {
+                    dba.Disconnect();
+                }
+            }
+        }
+
+        /// <summary>
+        /// 請求日: 伝票日付以降で最初の締日(締日1か締日２)。月末を越える締日はその月の末日
+        /// </summary>
+        /// <param name="m">請求先の顧客マスター</param>
+        private void setBillingDate(MasterCustomerRegData m)
+        {
+            if (dtp_DocumentDate.Value == null)
+            {
+                return;
+            }
+
+            DateTime documentDate = dtp_DocumentDate.Value.Value.Date;
+
+            DateTime? billingDate = null;
+
+            // The first cut-off on or after the document date falls in its month or the next.
+            for (int i = 0; i < 2; i++)
+            {
+                DateTime month = new DateTime(documentDate.Year, documentDate.Month, 1).AddMonths(i);
+
+                foreach (int? cutoff in new int?[] { m.CutoffDate1, m.CutoffDate2 })
+                {
+                    if (cutoff.HasValue)
+                    {
+                        DateTime day = getDayOfMonth(month, cutoff.Value);
+
+                        if (day >= documentDate && (billingDate == null || day < billingDate))
+                        {
+                            billingDate = day;
+                        }
+                    }
+                }
+            }
+
+            dtp_BillingDate.Value = billingDate;
+        }
+
+        /// <summary>
+        /// 入金予定日: 請求日から請求回収日(月)か月後の、請求回収日(日)
+        /// </summary>
+        /// <param name="m">請求先の顧客マスター</param>
+        private void setDatePayment(MasterCustomerRegData m)
+        {
+            if (dtp_BillingDate.Value == null || !m.DateRecoveryMonths.HasValue || !m.DateRecoveryDay.HasValue)
+            {
+                return;
+            }
+
+            DateTime billingDate = dtp_BillingDate.Value.Value;
+
+            DateTime month = new DateTime(billingDate.Year, billingDate.Month, 1).AddMonths(m.DateRecoveryMonths.Value);
+
+            dtp_DatePayment.Value = getDayOfMonth(month, m.DateRecoveryDay.Value);
+        }
+
+        /// <summary>
+        /// 月の指定日。月末を越える日はその月の末日
+        /// </summary>
+        private static DateTime getDayOfMonth(DateTime month, int day)
+        {
+            return new DateTime(month.Year, month.Month, Math.Min(day, DateTime.DaysInMonth(month.Year, month.Month)));
+        }
+
+        #endregion 請求
     }
 }
