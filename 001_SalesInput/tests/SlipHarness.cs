@@ -13,12 +13,14 @@ namespace PayMaster.Tests
     /// <summary>
     /// テスト DB(App.config の InitParam)に伝票画面が読むマスターを用意する
     /// </summary>
-    public sealed class SlipMasters
+    public sealed class SlipMasters : IDisposable
     {
+        /// <summary>このテストが使うテーブル</summary>
+        private const string Tables = "社員マスター, 社員情報マスター, 顧客マスター, 請求先マスター, 業務マスター, 売上管理テーブル, 売上明細テーブル, 売上詳細マスター, 売上マスター";
+
         public SlipMasters()
         {
-            Db.Sql("TRUNCATE 社員マスター, 社員情報マスター, 顧客マスター, 請求先マスター, 業務マスター, 売上管理テーブル, 売上明細テーブル, 売上詳細マスター, 売上マスター RESTART IDENTITY");
-            Db.Sql("DELETE FROM 売上項目マスター WHERE 売上項目id <> 999");
+            Dispose();
             Db.Insert("社員マスター (社員id, 氏名)", new object[] { 1, "営業一郎" }, new object[] { 2, "営業二郎" });
             // 顧客1: 締日15日と末日、翌月末回収、四捨五入。顧客2: 締日20日、2か月後10日回収、切り捨て
             Db.Insert("顧客マスター (顧客id, 得意先コード, 会社名, 取引区分, 締日1, 締日2, 請求回収月, 請求回収日, 端数)",
@@ -30,6 +32,12 @@ namespace PayMaster.Tests
                 new object[] { "A100", "急ぎ対応", "Q-1", "Q-1a", null },
                 new object[] { "B200", "急ぎ対応", "Q-2", null, "Q-2b" });
             Db.Insert("売上項目マスター", new object[] { 1, "機械加工", 1, "旋盤加工" }, new object[] { 2, "機械加工", 2, "フライス加工" });
+        }
+
+        public void Dispose()
+        {
+            Db.Sql("TRUNCATE " + Tables + " RESTART IDENTITY");
+            Db.Sql("DELETE FROM 売上項目マスター WHERE 売上項目id <> 999");
         }
 
         /// <summary>
