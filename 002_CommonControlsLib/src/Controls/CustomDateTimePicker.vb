@@ -28,7 +28,8 @@ Public Class CustomDateTimePicker
         MyBase.New()
 
         '表示フォーマットの初期化。
-        MyBase.CustomFormat = String.Empty
+        ' Mono shows nothing for an empty CustomFormat, so the date pattern is set from the start.
+        MyBase.CustomFormat = GetFormatForDate()
         ' With the Custom format, CustomFormat alone drives the display. Value, NullValueSupport
         ' and OriginalFormatForDate set it to the date pattern or the blank pattern.
         MyBase.Format = DateTimePickerFormat.Custom
