@@ -102,4 +102,20 @@ Public Class OtherControlsTests
         Assert.Equal(1, grid.Columns.Count)
     End Sub
 
+    <Fact>
+    Public Sub DateTimePicker_ShowsTheDatePatternFromTheStart()
+        Dim dtp = Add(New CustomDateTimePicker())
+        dtp.Value = New Date(2024, 3, 15)
+        Assert.Equal("2024/03/15", dtp.Text)
+    End Sub
+
+    <Theory>
+    <InlineData("09:30", True)>
+    <InlineData("25:70", False)>
+    Public Sub MaskedTextBox_ValidateText_ConvertsThroughValidatingType(ByVal aText As String, ByVal aValid As Boolean)
+        Dim msk = Add(New CustomMaskedTextBox() With {.Mask = "90:00", .ValidatingType = GetType(Date)})
+        msk.Text = aText
+        Assert.Equal(aValid, msk.ValidateText() IsNot Nothing)
+    End Sub
+
 End Class
