@@ -5,11 +5,7 @@
 -- ===== masters =====
 CREATE TABLE システム情報マスター (
     システム情報id integer PRIMARY KEY,
-    会社名 varchar(100),
-    郵便番号 varchar(10),
-    住所 varchar(200),
-    電話番号 varchar(20),
-    fax番号 varchar(20)
+    会社名 varchar(100)
 );
 
 CREATE TABLE 区分マスター (
@@ -43,9 +39,7 @@ CREATE TABLE 顧客担当者マスター (
     担当者id serial PRIMARY KEY,
     氏名 varchar(50),
     フリガナ varchar(100),
-    部署名 varchar(100),
-    電話番号 varchar(20),
-    メールアドレス varchar(100)
+    部署名 varchar(100)
 );
 
 CREATE TABLE メーカーマスター (
@@ -61,14 +55,12 @@ CREATE TABLE 社員マスター (
     社員番号 varchar(20),
     氏名 varchar(50),
     フリガナ varchar(100),
-    入社日 date,
     退職日 date
 );
 
 CREATE TABLE 社員情報マスター (
     社員id integer PRIMARY KEY,
-    部署名 varchar(100),
-    役職 varchar(50)
+    部署名 varchar(100)
 );
 
 CREATE TABLE 納入方法マスター (
@@ -207,9 +199,7 @@ CREATE TABLE 工数詳細マスター (
     no3 integer NOT NULL,
     no4 integer NOT NULL,
     開始時間 timestamp NOT NULL,
-    終了時間 timestamp,
-    指示書no varchar(20),
-    作業時間 numeric(6,2)
+    指示書no varchar(20)
 );
 
 CREATE TABLE 日報データテーブル (
@@ -219,8 +209,7 @@ CREATE TABLE 日報データテーブル (
     工程id integer,
     作業id integer,
     開始時刻 timestamp NOT NULL,
-    終了時刻 timestamp,             -- NULL while the work is still going on
-    作業内容 text
+    終了時刻 timestamp              -- NULL while the work is still going on
 );
 
 CREATE TABLE 作業予定設定テーブル (
@@ -231,7 +220,6 @@ CREATE TABLE 作業予定設定テーブル (
     指示書no varchar(20),
     工程id integer,
     作業id integer,
-    予定時間 numeric(6,2),
     備考 text
 );
 

@@ -26,7 +26,6 @@ namespace CommonClassLib.Db
         /// </summary>
         public void Connect()
         {
-            Disconnect();
             NpgsqlConnection connection = new NpgsqlConnection(PostgreSQLAccess.MakeConnectionString());
             connection.Open();
             _connection = connection;

@@ -1,4 +1,3 @@
-using System;
 using Npgsql;
 using CommonClassLib.Globals;
 
@@ -52,24 +51,12 @@ namespace CommonClassLib.Db
         }
 
         /// <summary>
-        /// 接続する。既に接続中なら何もしない。
+        /// 接続する
         /// </summary>
         public void Connect()
         {
-            if (_connection != null)
-            {
-                return;
-            }
             NpgsqlConnection connection = new NpgsqlConnection(MakeConnectionString());
-            try
-            {
-                connection.Open();
-            }
-            catch
-            {
-                connection.Dispose();
-                throw;
-            }
+            connection.Open();
             _connection = connection;
         }
 
@@ -78,21 +65,11 @@ namespace CommonClassLib.Db
         /// </summary>
         public void Disconnect()
         {
-            try
+            EndTransaction(false);
+            if (_connection != null)
             {
-                EndTransaction(false);
-            }
-            catch (Exception)
-            {
-                // 接続ごと閉じるので、ロールバックの失敗は無視する
-            }
-            finally
-            {
-                if (_connection != null)
-                {
-                    _connection.Dispose();
-                    _connection = null;
-                }
+                _connection.Dispose();
+                _connection = null;
             }
         }
 
@@ -109,14 +86,6 @@ namespace CommonClassLib.Db
         /// </summary>
         internal void BeginTransaction()
         {
-            if (_connection == null)
-            {
-                throw new InvalidOperationException("データベースに接続されていません。");
-            }
-            if (_transaction != null)
-            {
-                throw new InvalidOperationException("トランザクションは既に開始されています。");
-            }
             _transaction = _connection.BeginTransaction();
         }
 
@@ -131,20 +100,13 @@ namespace CommonClassLib.Db
                 return;
             }
             _transaction = null;
-            try
+            if (commit)
             {
-                if (commit)
-                {
-                    transaction.Commit();
-                }
-                else
-                {
-                    transaction.Rollback();
-                }
+                transaction.Commit();
             }
-            finally
+            else
             {
-                transaction.Dispose();
+                transaction.Rollback();
             }
         }
 
@@ -176,10 +138,6 @@ namespace CommonClassLib.Db
         /// <summary>トランザクションを確定する</summary>
         public void Commit()
         {
-            if (_owner.GetTransaction == null)
-            {
-                throw new InvalidOperationException("トランザクションが開始されていません。");
-            }
             _owner.EndTransaction(true);
         }
 

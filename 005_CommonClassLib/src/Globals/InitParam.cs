@@ -29,24 +29,20 @@ namespace CommonClassLib.Globals
         }
 
         /// <summary>
-        /// PostgreSQL 接続設定(キー "Postgres.～")。アドレスとポートは未設定ならこの機械(127.0.0.1:5432)。
+        /// PostgreSQL 接続設定(キー "Postgres.～")
         /// </summary>
         public static class Postgres
         {
             /// <summary>IPアドレス</summary>
             public static string IpAddress
             {
-                get { return ConfigurationManager.AppSettings["Postgres.IpAddress"] ?? "127.0.0.1"; }
+                get { return ConfigurationManager.AppSettings["Postgres.IpAddress"]; }
             }
 
             /// <summary>ポート番号</summary>
             public static int Port
             {
-                get
-                {
-                    string port = ConfigurationManager.AppSettings["Postgres.Port"];
-                    return string.IsNullOrEmpty(port) ? 5432 : int.Parse(port);
-                }
+                get { return int.Parse(ConfigurationManager.AppSettings["Postgres.Port"]); }
             }
 
             /// <summary>ユーザー名</summary>

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.Linq;
 using System.Reflection;
 using Npgsql;
@@ -144,9 +143,8 @@ namespace CommonClassLib.Accessor.Db
                 _datas = datas;
                 return true;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Trace.WriteLine(ex);
                 _datas = datas;
                 return false;
             }
@@ -165,9 +163,8 @@ namespace CommonClassLib.Accessor.Db
                     return command.ExecuteNonQuery();
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Trace.WriteLine(ex);
                 return -1;
             }
         }

@@ -11,14 +11,6 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public int システム情報ID;
         /// <summary>会社名</summary>
         public string 会社名;
-        /// <summary>郵便番号</summary>
-        public string 郵便番号;
-        /// <summary>住所</summary>
-        public string 住所;
-        /// <summary>電話番号</summary>
-        public string 電話番号;
-        /// <summary>FAX番号</summary>
-        public string FAX番号;
     }
 
     /// <summary>
@@ -68,8 +60,6 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public int? 工程ID;
         /// <summary>作業ID</summary>
         public int? 作業ID;
-        /// <summary>予定時間</summary>
-        public decimal? 予定時間;
         /// <summary>備考</summary>
         public string 備考;
     }
@@ -143,12 +133,8 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public int NO4;
         /// <summary>開始時間</summary>
         public DateTime 開始時間;
-        /// <summary>終了時間</summary>
-        public DateTime? 終了時間;
         /// <summary>指示書No</summary>
         public string 指示書No;
-        /// <summary>作業時間</summary>
-        public decimal? 作業時間;
     }
 
     /// <summary>
@@ -203,8 +189,6 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public DateTime 開始時刻;
         /// <summary>終了時刻</summary>
         public DateTime? 終了時刻;
-        /// <summary>作業内容</summary>
-        public string 作業内容;
     }
 
     /// <summary>
@@ -313,8 +297,6 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public string 氏名;
         /// <summary>フリガナ</summary>
         public string フリガナ;
-        /// <summary>入社日</summary>
-        public DateTime? 入社日;
         /// <summary>退職日</summary>
         public DateTime? 退職日;
     }
@@ -328,8 +310,6 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public int 社員ID;
         /// <summary>部署名</summary>
         public string 部署名;
-        /// <summary>役職</summary>
-        public string 役職;
     }
 
     /// <summary>
@@ -438,9 +418,5 @@ namespace CommonClassLib.Types.Db.Tables.PostgreSQL
         public string フリガナ;
         /// <summary>部署名</summary>
         public string 部署名;
-        /// <summary>電話番号</summary>
-        public string 電話番号;
-        /// <summary>メールアドレス</summary>
-        public string メールアドレス;
     }
 }
