@@ -713,7 +713,7 @@ Namespace Controls
 
                 ' IntegerOffset 0, the default, leaves the integer digits unlimited.
                 If _IntegerOffset > 0 Then
-                    Dim _aVal As Double = OriginalMath.FractionProcessing(aValue, 0, IFractionProcessingKind.FractionProcessingKind.Drop)
+                    Dim _aVal As Double = OriginalMath.FractionProcessing(_Value, 0, IFractionProcessingKind.FractionProcessingKind.Drop)
                     Dim _comp As Integer = 1
 
                     ' _comp becomes the largest number with IntegerOffset digits, 999 for 3. The 0

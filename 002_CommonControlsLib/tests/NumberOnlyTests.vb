@@ -1,5 +1,3 @@
-Imports Kind = CommonControlsLib.Controls.IFractionProcessingKind.FractionProcessingKind
-
 Public Class NumberOnlyTests
     Inherits FormTest
 
@@ -22,6 +20,7 @@ Public Class NumberOnlyTests
     <InlineData("12.345", 2, Kind.Round, "12.35")>
     <InlineData("3.1", 2, Kind.Drop, "3.10")>
     <InlineData("12.9", 0, Kind.Drop, "12")>
+    <InlineData("１２３", 0, Kind.Drop, "123")>
     <InlineData("abc", 0, Kind.Drop, "")>
     Public Sub Leaving_KeepsFloatOffsetDecimals_DroppedOrRounded_AndNonNumbersClearValue(ByVal aText As String, ByVal aFloatOffset As Short, ByVal aKind As Kind, ByVal aExpected As String)
         Dim num = Add(New CustomTextBoxForNumberOnly() With {.FloatOffset = aFloatOffset, .FractionProcessingKind = aKind})
@@ -56,6 +55,16 @@ Public Class NumberOnlyTests
 
         Assert.Equal(aText, num.Text)
         Assert.Equal(aValue, num.Value)
+    End Sub
+
+    <Fact>
+    Public Sub SetValue_WithoutMinusValueSupport_CutsTheDigitsOfTheAbsoluteValue()
+        Dim num = Add(New CustomTextBoxForNumberOnly() With {.FloatOffset = 1, .IntegerOffset = 3})
+
+        num.Value = -12345.6
+
+        Assert.Equal("345.6", num.Text)
+        Assert.Equal(12345.6, num.Value)
     End Sub
 
     <Theory>

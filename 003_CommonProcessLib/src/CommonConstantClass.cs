@@ -430,9 +430,7 @@ namespace CommonProcessLib
 			year = int.Parse(DateTime.Now.ToString("%y"));
 			switchingMonth = DateTime.Now.Month;
 
-			// Unlike getTargetDateYear, this uses <=, so January is not shifted and only February
-			// to May count as the previous year.
-			if ((switchingMonth <= CommonConstantClass.switchingMonthStart
+			if ((switchingMonth < CommonConstantClass.switchingMonthStart
 				|| switchingMonth >= CommonConstantClass.switchingMonthEnd) == false)
 			{
 				year--;

@@ -116,6 +116,13 @@ namespace CommonProcessLib.Tests
             cell.Value = "青";
             Assert.Equal("|青", Texts(control.getDataGridViewData(0))[1]);
             Assert.False(control.RenewalComboBoxCell(0, 0, labels));
+            using (var closer = new Timer { Interval = 200 })
+            {
+                // 例外(無い行)はメッセージを出し、セルを変えずに false
+                closer.Tick += (s, e) => { foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f != form).ToArray()) f.Close(); };
+                closer.Start();
+                Assert.False(control.RenewalComboBoxCell(5, 1, labels));
+            }
             Assert.True(control.DeleteComboBoxCell(0, 1));
             Assert.Empty(cell.Items);
 
@@ -186,28 +193,17 @@ namespace CommonProcessLib.Tests
 
             grid.CurrentCell = grid.Rows[0].Cells[3];
             Assert.True(grid.BeginEdit(true));
-            grid.EditingControl.Text = "09:45";
+            var editor = Assert.IsType<DataGridViewMaskedTextBoxEditingControl>(grid.EditingControl);
+            Assert.Equal("12:30", editor.Text);
+            editor.Text = "0945";
+            Assert.Equal("09:45", editor.Text);
+            Assert.True(editor.EditingControlValueChanged);
             Assert.True(grid.EndEdit());
 
             Assert.Equal("09:45", grid.Rows[0].Cells[3].Value);
             Assert.Same(typeof(DataGridViewMaskedTextBoxEditingControl), grid.Rows[0].Cells[3].EditType);
             Assert.Equal("00:00", ((DataGridViewMaskedTextBoxColumn)column.Clone()).Mask);
             Assert.Throws<InvalidCastException>(() => column.CellTemplate = new DataGridViewTextBoxCell());
-        }
-
-        [Fact]
-        public void MaskedEditingControl_GivesTheMaskedTextAndReportsTheChange()
-        {
-            // Mono's text-box cell hosts its own editor, so the grid is played here as .NET plays it.
-            var editor = new DataGridViewMaskedTextBoxEditingControl { Mask = "00:00" };
-            control.Add(new object[] { "A", 1, null });
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            editor.EditingControlDataGridView = grid;
-
-            editor.EditingControlFormattedValue = "1230";
-
-            Assert.Equal("12:30", editor.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Formatting));
-            Assert.True(editor.EditingControlValueChanged);
         }
     }
 

@@ -82,10 +82,10 @@ namespace CommonProcessLib.Tests
         }
 
         [Fact]
-        public void GetNowYear_OnlyFebruaryToMayCountAsPreviousYear()
+        public void GetNowYear_JanuaryToMayCountAsPreviousYear()
         {
             DateTime now = DateTime.Now;
-            Assert.Equal(now.Year % 100 - (now.Month >= 2 && now.Month <= 5 ? 1 : 0), CommonConstantClass.getNowYear());
+            Assert.Equal(now.Year % 100 - (now.Month <= 5 ? 1 : 0), CommonConstantClass.getNowYear());
         }
 
         [Fact]
@@ -126,6 +126,7 @@ namespace CommonProcessLib.Tests
             Assert.Equal(7, StringOperation.GetByteCount("aあいう"));
             Assert.Equal(0, StringOperation.GetByteCount(null));
             Assert.Equal("aあ", StringOperation.LeftByte("aあいう", 3));
+            Assert.Equal("aあ", StringOperation.LeftByte("aあいう", 4));
             Assert.Equal("aあいう", StringOperation.LeftByte("aあいう", 10));
             Assert.Equal("あい", StringOperation.MidByte("aあいう", 2, 4));
             Assert.Equal("いう", StringOperation.MidByte("aあいう", 4));

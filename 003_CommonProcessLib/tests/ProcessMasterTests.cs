@@ -87,6 +87,8 @@ namespace CommonProcessLib.Tests
                 Assert.Equal("乙", Manufacturer._GetData(clientId, "M3").メーカー名);
                 Assert.Equal(3, Manufacturer._GetDatas().Count(m => m.顧客ID == clientId));
             });
+            // 接続せずに呼ぶと取得に失敗し、メッセージには顧客IDが出る
+            Assert.Contains("顧客ID[" + clientId + "]", Assert.Throws<Exception>(() => Manufacturer._GetData(clientId, "M3")).Message);
 
             Assert.Equal(new[] { "M1", "M2", "M3" }, Manufacturer.GetData(clientId).Select(m => m.メーカーID));
             Assert.Equal(new[] { "M1", "M2" }, Manufacturer.GetNameData(clientId, "甲").Select(m => m.メーカーID));

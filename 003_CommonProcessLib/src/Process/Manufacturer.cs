@@ -173,10 +173,9 @@ namespace CommonProcessLib.Process
                 bool ret = accessor.SelectByKey(顧客ID, メーカーID);
                 if (ret == false)
                 {
-                    // The value placed in the ID brackets is メーカーID, not 顧客ID.
                     throw (new Exception(string.Format("{0}から顧客ID[{1}]のメーカーマスター情報取得に失敗しました。",
                         "メーカーマスター",
-                        メーカーID)));
+                        顧客ID)));
                 }
 
                 // Only the first row is taken when several match the key.

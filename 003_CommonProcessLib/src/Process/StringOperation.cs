@@ -35,12 +35,12 @@ namespace CommonProcessLib.Process
             {
                 result = MidByte(aTarget, 1, ByteSize);
             
-                //バイト数を超えるようなら、一文字削る
-                if (GetByteCount(result) > ByteSize)
+                //バイト数を超える間、一文字ずつ削る
+                while (GetByteCount(result) > ByteSize)
                 {
-                    // A cut in the middle of a 2-byte character decodes to a replacement char that
-                    // still counts bytes, so the last char is dropped. With "あいう" and 3 bytes, the
-                    // cut gives "あ" plus a fragment, and the result becomes "あ".
+                    // A cut in the middle of a 2-byte character decodes to replacement chars that
+                    // still count bytes (one on .NET, two on Mono), so the last char is dropped until
+                    // the result fits. With "あいう" and 3 bytes the result becomes "あ".
                     result = result.Substring(0, result.Length - 1);
                 }
 

@@ -351,10 +351,8 @@ namespace CommonProcessLib.Control.DataGridViewControl
             }
             catch (Exception ex)
             {
-                // Any exception is shown to the user and the method still returns true, so callers
-                // see the same result as success.
                 MessageBox.Show(ex.Message);
-                return true;
+                return false;
             }
         }
 

@@ -28,18 +28,19 @@ namespace CommonProcessLib.CustomControl.DataGridViewMaskedTextBox
         /// <param name="dataGridViewCellStyle">ボディーセルの初期の見え方を定義する System.Windows.Forms.DataGridViewCellStyle。</param>
         public override void InitializeEditingControl(int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle)
         {
-            // The base call must run first so the editing control exists; the text and mask are
-            // then set on top of what it prepared.
-            base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
+            // On .NET the base call must run first so the editing control is set up; the mask and
+            // text are then set on top of what it prepared. Mono's text-box cell would instead put
+            // its own text box in place of the editor that EditType names, which Mono's grid has
+            // already hosted, so there the base call is skipped.
+            if (Type.GetType("Mono.Runtime") == null)
+            {
+                base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
+            }
             // The cast yields null if another editing control is hosted, and then the setup is
             // skipped.
             DataGridViewMaskedTextBoxEditingControl ctl = this.DataGridView.EditingControl as DataGridViewMaskedTextBoxEditingControl;
             if (ctl != null)
             {
-                // A null cell value shows as an empty string; otherwise ToString of the stored
-                // value is used, not the formatted value passed in.
-                ctl.Text = this.Value != null ? this.Value.ToString() : "";
-
                 //セルを作成するときのテキストボックスのマスク設定
                 DataGridViewMaskedTextBoxColumn column = this.OwningColumn as DataGridViewMaskedTextBoxColumn;
                 // The mask is copied only when the owning column is a
@@ -48,6 +49,11 @@ namespace CommonProcessLib.CustomControl.DataGridViewMaskedTextBox
                 {
                     ctl.Mask = column.Mask;
                 }
+
+                // The text goes in after the mask, since Mono's MaskedTextBox empties its text
+                // when a mask is set. A null cell value shows as an empty string; otherwise
+                // ToString of the stored value is used, not the formatted value passed in.
+                ctl.Text = this.Value != null ? this.Value.ToString() : "";
             }
         }
 
