@@ -406,10 +406,6 @@ namespace ProcessDirective
                         txtVal = row.Cells[dataGridLogistics.Name].Value.ToString();
                         DataGridViewComboBoxCell datagridComBo = (DataGridViewComboBoxCell)row.Cells[dataGridLogistics.Name];
 
-                        // Assumes the logistics combo has at least two items; indexing item 1
-                        // throws if it has fewer, and the exception surfaces as an error message
-                        // from the click handler. The value is not used afterwards.
-                        System.Data.DataRowView drv = (System.Data.DataRowView)datagridComBo.Items[1];
                         // The cell holds the display text, so it is mapped back to the value
                         // column (column 1) of the matching item before CheckCode; if no display
                         // name matches, the display text itself is checked.
@@ -877,15 +873,16 @@ namespace ProcessDirective
                     return;
                 }
 
-                // With no client selected there is nothing to look departments up by, so the
-                // department combo is cleared and left empty.
-                if (cmbClient.SelectedItem == null || string.IsNullOrEmpty(cmbClient.SelectedItem.Id))
+                // The client is looked up from the box's text, picked or typed. With no listed client
+                // there is nothing to look departments up by, so the department combo is cleared
+                // and left empty.
+                if (string.IsNullOrEmpty(getComboId(cmbClient)))
                 {
                     clientId = null;
                 }
                 else
                 {
-                    clientId = int.Parse(cmbClient.SelectedItem.Id);
+                    clientId = int.Parse(getComboId(cmbClient));
                 }
 
                 #region cmb部署以外をクリア処理
@@ -985,6 +982,9 @@ namespace ProcessDirective
             dataGridLogistics.ValueMember = "手配先名";
 
             dgvPartsInfo.Rows.Clear();
+            // 新規行を作り直し、手配先リストを持たせる(Mono は既にある新規行に列のリストを渡さない)
+            dgvPartsInfo.AllowUserToAddRows = false;
+            dgvPartsInfo.AllowUserToAddRows = true;
             if (rowCount > 0)
             {
                 dgvPartsInfo.Rows.Add(rowCount);
@@ -1048,6 +1048,7 @@ namespace ProcessDirective
             業務マスターTableDataSetType header = new 業務マスターTableDataSetType();
             header.指示書No = drctvNo;
             header.ジョブ名 = txtJobName.Text;
+            header.入力日 = DateTime.Today;
             header.備考 = txtOtherInfo.Text;
             header.受注日 = dtpOrderDay.Value.Value.Date;
             //納入日

@@ -33,7 +33,8 @@ namespace ProcessDirective.Tests
             Db.Insert("納入方法マスター", new object[] { "D1", "持参" }, new object[] { "D2", "宅配便" });
             Db.Insert("工程概要マスター", new object[] { "P1", "設計" }, new object[] { "P2", "加工" }, new object[] { "P3", "塗装" });
             Db.Insert("入手資料マスター", new object[] { "G1", "図面" }, new object[] { "G2", "仕様書" });
-            Db.Insert("手配先マスター", new object[] { "L1", "社内" }, new object[] { "L2", "外注" });
+            // 手配先は1行(登録がリストの2行目を前提にしないこと)
+            Db.Insert("手配先マスター", new object[] { "L2", "外注" });
         }
 
         public void Dispose()

@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using CommonControlsLib.Controls;
 using Xunit;
@@ -49,6 +50,8 @@ namespace ProcessDirective.Tests
                 Assert.Equal(DateTime.Today, run.Get<CustomDateTimePicker>("dtpOrderDay").Value.Value.Date);
                 Assert.Equal(DateTime.Today, run.Get<CustomDateTimePicker>("dtpDeliveryDay").Value.Value.Date);
                 Assert.Equal("  :", run.Get<MaskedTextBox>("mskTxtDelTime").Text);
+                // 最初からある1行目の手配先にもリストがある
+                Assert.Equal(1, ((DataGridViewComboBoxCell)run.Get<DataGridView>("dgvPartsInfo").Rows[0].Cells["dataGridLogistics"]).Items.Count);
             }
         }
 
@@ -101,9 +104,9 @@ namespace ProcessDirective.Tests
                 run.Click("btnRegist");
 
                 Assert.Equal(new[] { "データ登録が完了しました" }, run.Messages);
-                var header = Db.Sql("SELECT 業務id, ジョブ名, 備考, 受注日, 納期, 出荷予定時刻, 顧客id, 担当者id, メーカー名, 部署名, 納入方法id, " +
+                var header = Db.Sql("SELECT 業務id, ジョブ名, 入力日, 備考, 受注日, 納期, 出荷予定時刻, 顧客id, 担当者id, メーカー名, 部署名, 納入方法id, " +
                     "工程概要id1, 工程概要id2, 工程概要id3, 入手資料id1, 入手資料id2, 営業担当者 FROM 業務マスター WHERE 指示書no = @p0", "2024-0100").Single();
-                Assert.Equal(new object[] { 2, "ジョブA", "備考A", DateTime.Today, DateTime.Today.AddDays(7), new TimeSpan(9, 30, 0), 1, 2,
+                Assert.Equal(new object[] { 2, "ジョブA", DateTime.Today, "備考A", DateTime.Today, DateTime.Today.AddDays(7), new TimeSpan(9, 30, 0), 1, 2,
                     "アルファ電機", "製造部", "D2", "P2", null, "P3", null, "G2", 1 }, header);
                 var parts = Db.Sql("SELECT 順番, 部品名称, データ名, 手配先id, 備考 FROM 業務詳細マスター WHERE 業務id = 2 ORDER BY 順番");
                 Assert.Equal(new object[] { 1, "部品1", "data1.dxf", "L2", "急ぎ" }, parts[0]);
@@ -202,11 +205,16 @@ namespace ProcessDirective.Tests
         }
 
         [Fact]
-        public void ChoosingAMaker_FillsItsDepartments()
+        public void ChoosingAMaker_AfterATypedClient_FillsItsDepartments()
         {
             using (var run = new FormRun())
             {
-                run.Pick("cmbClient", "山田製作所");
+                // 打った得意先(Mono のコンボの中のテキストボックスに入れる。選択項目は変わらない)
+                var client = run.Combo("cmbClient");
+                client.Focus();
+                ((Control)typeof(ComboBox).GetField("textbox_ctrl", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(client)).Text = "山田製作所";
+                run.Get<TextBox>("txtJobName").Focus();
+                Application.DoEvents();
 
                 run.Pick("cmbMaker", "アルファ電機");
 
