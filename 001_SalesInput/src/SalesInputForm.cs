@@ -191,7 +191,7 @@ namespace SalesInput
                 DataRowCollection SalesTable = dba.Select売上管理テーブルFor伝票番号(SlipNum);
 
                 // At least one row must exist for the slip number. With none, indexing throws, the
-                // catch shows the error, and the dialog still opens with whatever was set before.
+                // catch shows the error, and the dialog is not opened.
                 DataRow row = SalesTable[0];
 
                 _searchData = new SalesInputDataForTerms();
@@ -369,7 +369,7 @@ namespace SalesInput
                 _instructionsNumberData.DocumentDate = _searchData.DocumentDate;
                 _instructionsNumberData.DatePayment = _searchData.DatePayment;
                 // 請求先no must have parsed as an int above. Otherwise BillingNo has no value, .Value
-                // throws, the rest of the load is skipped, and the catch only shows the message.
+                // throws, and the catch shows the message without opening the dialog.
                 _instructionsNumberData.BillingID = _searchData.BillingNo.Value.ToString();
                 _instructionsNumberData.BillingDate = _searchData.BillingDate;
                 _instructionsNumberData.CustomerID = _searchData.Customer;
@@ -442,14 +442,15 @@ namespace SalesInput
             {
                 System.Windows.Forms.MessageBox.Show(f.Message, Application.ProductName, MessageBoxButtons.OK,
                     MessageBoxIcon.Error);
+
+                // A slip that failed to load is not opened, so it can't be saved over with partial data.
+                return DialogResult.Abort;
             }
             finally
             {
                 dba.Disconnect();
             }
 
-            // The dialog is shown even when loading failed, because the catch does not return
-            // early.
             return base.ShowDialog();
         }
 
@@ -533,7 +534,7 @@ namespace SalesInput
             }
 
             // Unlike the other columns, this uses double.Parse, so a non-empty value that is not a
-            // number throws and aborts the load.
+            // number throws and the slip is not opened.
             if (row["ドル単価"] != null && !string.IsNullOrEmpty(row["ドル単価"].ToString()))
             {
                 data.UnitPriceDol = double.Parse(row["ドル単価"].ToString());
@@ -592,10 +593,13 @@ namespace SalesInput
                             num = OtherCode;
                         }
                         // Find works on the table's primary key and returns null when the key is
-                        // absent, so the next line would then throw and the catch would stop the
-                        // whole load. _DetailDatas must be filled (by SetGridMember) before this
-                        // loop.
+                        // absent; such a line keeps what ShowDialog read. _DetailDatas must be
+                        // filled (by SetGridMember) before this loop.
                         Dr = _DetailDatas.Find(num);
+                        if (Dr == null)
+                        {
+                            continue;
+                        }
                         // These values replace the process names read from the detail master in
                         // ShowDialog.
                         p.ProcessName = Dr["工程名"].ToString();
@@ -749,9 +753,10 @@ namespace SalesInput
             // 入金日
             dtp_DatePayment.Value = _searchData.DatePayment;
 
-            // 顧客ID must be numeric text. An empty customer makes int.Parse throw a
-            // FormatException, which is caught in SalesInputForm_Load.
-            setBillingData(int.Parse(_searchData.Customer));
+            // An empty customer leaves 0, which no 顧客id has, so the list holds only the blank entry.
+            int customerId;
+            int.TryParse(_searchData.Customer, out customerId);
+            setBillingData(customerId);
 
 
 

@@ -175,17 +175,33 @@ namespace PayMaster.Tests
             Assert.Equal("14,815", run.Get<CustomTextBox>("tbx_TotalAmount").Text);
         }
 
+        // 顧客の無い伝票と、売上項目マスターから消えた項目(7)の明細も、条件と明細がすべて出る
+        [Theory]
+        [InlineData("UPDATE 売上管理テーブル SET 顧客id = NULL WHERE 伝票番号 = 5005", "旋盤加工")]
+        [InlineData("UPDATE 売上明細テーブル SET 詳細内容 = '7' WHERE 伝票番号 = 5005 AND 詳細番号 = 1", "")]
+        public void SlipWithoutCustomerOrWithARemovedItem_StillShowsTermsAndLines(string change, string firstDetail)
+        {
+            SlipMasters.Slip(5005, new DateTime(2024, 1, 20), null, null);
+            Db.Sql(change);
+
+            SlipRun run = SlipRun.Open(5005);
+
+            Assert.Empty(run.Messages);
+            Assert.Equal(new[] { firstDetail, "その他" }, run.Column("clm_Detail"));
+            Assert.Equal("伝票ごと", Selected(run, "cmb_TaxCategory"));
+            Assert.True(run.Get<RadioButton>("rbt_Real").Checked);
+            Assert.Equal("9,260", run.Get<CustomTextBox>("tbx_TotalAmount").Text);
+        }
+
         [Fact]
-        public void MissingSlipNumber_ShowsTheErrorAndStillOpens()
+        public void MissingSlipNumber_ShowsTheErrorAndDoesNotOpen()
         {
             Db.Sql("DELETE FROM 売上管理テーブル WHERE 伝票番号 = 5999");
 
             SlipRun run = SlipRun.Open(5999);
 
-            Assert.True(run.Opened);
+            Assert.False(run.Opened);
             Assert.Single(run.Messages);
-            Assert.Equal("5999", run.Get<CustomTextBox>("tbx_SlipNum").Text);
-            Assert.Equal(0, run.Get<DataGridView>("grid").Rows.Count);
         }
     }
 }
