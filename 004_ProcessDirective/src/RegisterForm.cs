@@ -555,7 +555,7 @@ namespace ProcessDirective
                 MessageBox.Show(strMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
                 // Resets EntryMode to new-entry mode after each save, including an overwrite, so
                 // the next save starts again as a new entry.
-                EntryMode.setMode(false);
+                EntryMode.setMode(true);
                 #endregion
             }
             catch (Exception ex)

@@ -112,6 +112,8 @@ namespace ProcessDirective.Tests
                 Assert.Equal(new object[] { 1, "部品1", "data1.dxf", "L2", "急ぎ" }, parts[0]);
                 Assert.Equal(new object[] { 2, "部品2", "", null, "" }, parts[1]);
                 Assert.Equal(2, parts.Count);
+                // 次の登録はまた新規登録として始まる
+                Assert.True(Register.EntryMode.IsNew);
             }
         }
 
