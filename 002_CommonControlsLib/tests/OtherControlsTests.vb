@@ -63,6 +63,18 @@ Public Class OtherControlsTests
     End Sub
 
     <Fact>
+    Public Sub GroupBox_Clear_ClearsChildrenWithTheSameTabIndex_InTheirOrder()
+        Dim grp = Add(New CustomGroupBox())
+        grp.Controls.Add(New CustomTextBox() With {.Name = "a", .Text = "x", .TabIndex = 0})
+        grp.Controls.Add(New CustomTextBox() With {.Name = "b", .Text = "y", .TabIndex = 0})
+
+        Assert.Equal(New String() {"a", "b"}, grp.GetControls(Of CustomTextBox)().ConvertAll(Function(c) c.Name))
+        grp.Clear()
+
+        Assert.Equal("", grp.Controls(0).Text & grp.Controls(1).Text)
+    End Sub
+
+    <Fact>
     Public Sub Label_Emphasis_SwitchesForeColorBetweenEmphasisAndNormal()
         Dim lbl = Add(New CustomLabel() With {.EmphasisForeColor = Color.Red, .NormalForeColor = Color.Navy})
 

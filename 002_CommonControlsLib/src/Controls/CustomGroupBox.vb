@@ -37,11 +37,11 @@ Public Class CustomGroupBox
         '先に一時的にタブインデックス順にソートさせてIDをキーにする。
         Dim sl As New SortedList()
         ' Only direct children are searched. A nested container is reached only if it matches T
-        ' itself. Two matching children with the same TabIndex make SortedList.Add throw
-        ' ArgumentException.
+        ' itself. The key holds TabIndex in its upper 32 bits and the count so far in its lower
+        ' ones, so children with the same TabIndex stay apart, in the order of Controls.
         For Each ctrl As Control In Controls
             If TypeOf (ctrl) Is T Then
-                sl.Add(ctrl.TabIndex, ctrl)
+                sl.Add(CLng(ctrl.TabIndex) << 32 Or sl.Count, ctrl)
             End If
         Next
         'ソートされたコントロールのリストの生成。
