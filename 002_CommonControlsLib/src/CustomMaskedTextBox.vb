@@ -672,9 +672,10 @@ Namespace Controls
             Dim _decimalValue As Decimal
 
             '数値化ができない場合Nothing設定
-            If Not IsNumeric(Me.Text) Then
-                ' Text that IsNumeric rejects, including an empty box, clears Value. SetValue then
-                ' empties the text, so invalid input is erased rather than kept.
+            If Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
+                ' Text that IsNumeric rejects, including an empty box, clears Value, and so does
+                ' text that Decimal cannot take, such as "1e3" or a number beyond its range.
+                ' SetValue then empties the text, so invalid input is erased rather than kept.
                 SetValue(CType(Nothing, Nullable(Of Double)))
             Else
                 ' StrConv with Narrow turns full-width input such as "１２３" into half-width
@@ -837,7 +838,7 @@ Namespace Controls
             Dim _decimalValue As Decimal
 
             '数値化ができない場合Nothing設定
-            If Not IsNumeric(Me.Text) Then
+            If Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
                 SetValue(CType(Nothing, Nullable(Of Double)))
             Else
                 _textValue = StrConv(Me.Text.Trim, VbStrConv.Narrow, 0)

@@ -22,6 +22,7 @@ Public Class NumberOnlyTests
     <InlineData("12.9", 0, Kind.Drop, "12")>
     <InlineData("１２３", 0, Kind.Drop, "123")>
     <InlineData("abc", 0, Kind.Drop, "")>
+    <InlineData("1e3", 0, Kind.Drop, "")>
     Public Sub Leaving_KeepsFloatOffsetDecimals_DroppedOrRounded_AndNonNumbersClearValue(ByVal aText As String, ByVal aFloatOffset As Short, ByVal aKind As Kind, ByVal aExpected As String)
         Dim num = Add(New CustomTextBoxForNumberOnly() With {.FloatOffset = aFloatOffset, .FractionProcessingKind = aKind})
 
