@@ -520,6 +520,8 @@ Namespace Controls
         ''' SetValue, which also rewrites Text.
         ''' </summary>
         Protected _Value As Nullable(Of Double)
+        ''' <summary>SetValue が最後に表示した文字列。</summary>
+        Protected _ValueText As String
         Protected _FloatOffset As Short = 0
         Protected _IntegerOffset As Short = 0
         Protected _MinusValueSupport As Boolean
@@ -672,7 +674,11 @@ Namespace Controls
             Dim _decimalValue As Decimal
 
             '数値化ができない場合Nothing設定
-            If Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
+            If Me.Text = _ValueText Then
+                ' Text that SetValue showed, maybe cut by IntegerOffset, is not parsed again: the
+                ' same value is set again, so Value keeps the full number.
+                SetValue(_Value)
+            ElseIf Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
                 ' Text that IsNumeric rejects, including an empty box, clears Value, and so does
                 ' text that Decimal cannot take, such as "1e3" or a number beyond its range.
                 ' SetValue then empties the text, so invalid input is erased rather than kept.
@@ -757,6 +763,7 @@ Namespace Controls
                 End If
 
             End If
+            _ValueText = Me.Text
             ' ValueChanged runs on every call, including Nothing and a value equal to the previous
             ' one.
             ValueChanged()
@@ -832,13 +839,17 @@ Namespace Controls
         ''' <remarks>主にフォーカスが外れた時に入力された値が所定の値であるかを確認するために使用します。</remarks>
         Protected Overrides Sub OnValidating(ByVal e As System.ComponentModel.CancelEventArgs)
             ' This repeats the conversion done in OnLostFocus. WinForms raises Validating and
-            ' LostFocus in an order that depends on how focus moved, so whichever runs second
-            ' parses text the first has already formatted.
+            ' LostFocus in an order that depends on how focus moved (.NET raises LostFocus first
+            ' for Focus and the mouse, Validating first for the keyboard; Mono raises Validating
+            ' first for Focus too), so whichever runs second finds the text the first has
+            ' formatted and sets the same value again.
             Dim _textValue As String
             Dim _decimalValue As Decimal
 
             '数値化ができない場合Nothing設定
-            If Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
+            If Me.Text = _ValueText Then
+                SetValue(_Value)
+            ElseIf Not IsNumeric(Me.Text) OrElse Not Decimal.TryParse(StrConv(Me.Text.Trim, VbStrConv.Narrow, 0), _decimalValue) Then
                 SetValue(CType(Nothing, Nullable(Of Double)))
             Else
                 _textValue = StrConv(Me.Text.Trim, VbStrConv.Narrow, 0)

@@ -59,6 +59,16 @@ Public Class NumberOnlyTests
     End Sub
 
     <Fact>
+    Public Sub Leaving_WithIntegerOffset_CutsOnlyTheDisplay_AndKeepsTheWholeValue()
+        Dim num = Add(New CustomTextBoxForNumberOnly() With {.FloatOffset = 1, .IntegerOffset = 3})
+
+        Enter(num, "12345.6")
+
+        Assert.Equal("345.6", num.Text)
+        Assert.Equal(12345.6, num.Value)
+    End Sub
+
+    <Fact>
     Public Sub SetValue_WithoutMinusValueSupport_CutsTheDigitsOfTheAbsoluteValue()
         Dim num = Add(New CustomTextBoxForNumberOnly() With {.FloatOffset = 1, .IntegerOffset = 3})
 
