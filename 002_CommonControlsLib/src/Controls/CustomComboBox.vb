@@ -234,8 +234,8 @@ Public Class CustomComboBox
             Dim setData As CustomComboBoxItemType
             For Each row As DataRow In aSetDatas
                 'アイテムのデータ設定。
-                id = row.Item(_IdField)
-                itemName = row.Item(_NameField)
+                id = Formater.GetString(row, _IdField)
+                itemName = Formater.GetString(row, _NameField, String.Empty)
                 'アイテム作成。
                 setData = New CustomComboBoxItemType(id, itemName)
                 'アイテムのコレクションへ追加。
