@@ -458,7 +458,10 @@ namespace CommonProcessLib
 			// 文字列をShift-Jis文字体系のbyte型配列に格納
 			bytes = enc.GetBytes(value.PadRight(length));
 			// 0～指定した文字数分切り取り
-			return enc.GetString(bytes, 0, length);
+			string result = enc.GetString(bytes, 0, length);
+			// 2バイト文字の途中で切れた分(置き換え文字)は、バイト数に収まるまで一文字ずつ削る
+			while (enc.GetByteCount(result) > length) result = result.Substring(0, result.Length - 1);
+			return result;
 		}
 	}
 }

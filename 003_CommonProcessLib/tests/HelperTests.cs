@@ -66,6 +66,7 @@ namespace CommonProcessLib.Tests
         [Theory]
         [InlineData("あいう", 4, "あい")]
         [InlineData("ab", 4, "ab  ")]
+        [InlineData("あいう", 3, "あ")]
         public void LeftB_CutsOrPadsToShiftJisBytes(string value, int length, string expected)
         {
             Assert.Equal(expected, CommonConstantClass.LeftB(value, length));
@@ -129,8 +130,11 @@ namespace CommonProcessLib.Tests
             Assert.Equal("aあ", StringOperation.LeftByte("aあいう", 4));
             Assert.Equal("aあいう", StringOperation.LeftByte("aあいう", 10));
             Assert.Equal("あい", StringOperation.MidByte("aあいう", 2, 4));
+            Assert.Equal("いう", StringOperation.MidByte("aあいう", 4, 6));
+            Assert.Equal("あいう", StringOperation.MidByte("aあいう", 2, 8));
             Assert.Equal("いう", StringOperation.MidByte("aあいう", 4));
             Assert.Equal("う", StringOperation.RightByte("aあいう", 2));
+            Assert.Equal("aあいう", StringOperation.RightByte("aあいう", 10));
         }
 
         [Fact]

@@ -79,9 +79,9 @@ namespace CommonProcessLib.Process
                 throw ex;
             }
 
-            // When the string already fits within ByteSize, it is returned whole and StartValue is
-            // ignored.
-            if (GetByteCount(result) > ByteSize)
+            // A string that already fits within ByteSize from its first byte is returned whole,
+            // as are null and empty strings.
+            if (GetByteCount(result) > ByteSize || (StartValue > 1 && GetByteCount(result) > 0))
             {
 
                 byte[] temp;
@@ -90,9 +90,9 @@ namespace CommonProcessLib.Process
 
                 temp = encoding.GetBytes(aTarget);
                 
-                // StartValue is converted to a 0-based byte offset, and the cut may split a 2-byte
-                // character.
-                result = encoding.GetString(temp, StartValue - 1, ByteSize);
+                // StartValue is converted to a 0-based byte offset, the cut stops at the end of the
+                // string, and it may split a 2-byte character.
+                result = encoding.GetString(temp, StartValue - 1, Math.Min(ByteSize, temp.Length - StartValue + 1));
             }
 
             return result;
@@ -110,8 +110,8 @@ namespace CommonProcessLib.Process
             System.Text.Encoding encoding = System.Text.Encoding.GetEncoding(
                         ENCODINGTYPE);
             temp = encoding.GetBytes(target);
-            // ByteSize larger than the byte length makes the offset negative and GetString throws.
-            return encoding.GetString(temp, temp.Length - ByteSize, ByteSize);
+            // ByteSize larger than the byte length returns the whole string.
+            return encoding.GetString(temp, Math.Max(0, temp.Length - ByteSize), Math.Min(ByteSize, temp.Length));
         }
        
         public static int GetByteCount(string aTarget)
