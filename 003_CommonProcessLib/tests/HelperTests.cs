@@ -244,6 +244,7 @@ namespace CommonProcessLib.Tests
         {
             Assert.Equal(Operation.線種10Array.Select(Operation.Get工程Name), Operation.Get工程NameList("10"));
             Assert.Equal(Operation.線種04Array.Count, Operation.Get工程NameList("04").Count);
+            Assert.Equal(new[] { DEF._旋盤, DEF._MC }, Operation.Get工程NameList("07").Skip(12).Take(2));
             Assert.Empty(Operation.Get工程NameList("09"));
         }
 

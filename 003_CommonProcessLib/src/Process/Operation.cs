@@ -605,7 +605,7 @@ namespace CommonProcessLib.Process
 			14,
 			15,
 			17,
-			17,
+			16,
 			18,
 			19,
 			20,
