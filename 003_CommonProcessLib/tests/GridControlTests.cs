@@ -247,6 +247,8 @@ namespace CommonProcessLib.Tests
             Assert.False(FileOperation.CheckFile(dir + "a.txt"));
             Assert.True(FileOperation.Delete(dir + "a.txt"));
             Assert.False(FileOperation.Delete(""));
+            // 消せないもの(フォルダ)は false
+            Assert.False(FileOperation.Delete(dir));
             Assert.False(FileOperation.CheckFile(null));
         }
 

@@ -87,15 +87,15 @@ namespace CommonProcessLib.Control.Operation
 			}
 			catch (IOException IO)
 			{
-				// A locked or in-use file is logged and still reported as true.
+				// A locked or in-use file is logged and reported as false.
 				Debug.Write(IO.Message + "\n\r");
-				return true;
+				return false;
 			}
 			catch (UnauthorizedAccessException Un)
 			{
-				// Lack of permission is likewise logged and reported as true.
+				// Lack of permission is likewise logged and reported as false.
 				Debug.Write(Un.Message + "\n\r");
-				return true;
+				return false;
 			}
 
 			catch (Exception except)
