@@ -64,6 +64,11 @@ namespace CommonProcessLib.Tests
             Assert.Single(control.getDataGridViewDatas());
             Assert.Null(control.getDataGridViewData(1));
             Assert.True(grid.Rows[0].Selected);
+
+            // 新しい行の欄がある表では、その上に足した行に書く
+            grid.AllowUserToAddRows = true;
+            control.Add(new object[] { "材料", 1, null });
+            Assert.Equal(new object[] { "部品", "材料", null }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value));
         }
 
         [Fact]
@@ -73,6 +78,11 @@ namespace CommonProcessLib.Tests
 
             Assert.Equal(new[] { "|部品", "9|", "|" }, Texts(control.getDataGridViewData(0)));
             Assert.Equal(2, kinds.Rows.Count);
+
+            // 表の無い設定の列は一覧をそのままにして行を書く
+            controlData[0] = new DataGridViewControlData(null, 1, true);
+            control.Add(new object[] { "材料", null, "x" });
+            Assert.Equal(new[] { "|材料", "|", "|x" }, Texts(control.getDataGridViewData(1)));
         }
 
         [Fact]
@@ -182,6 +192,10 @@ namespace CommonProcessLib.Tests
             control.DeleteRowAll();
 
             Assert.Equal(0, grid.Rows.Count);
+            grid.AllowUserToAddRows = true;
+            control.Add(new object[] { "C", 1, null });
+            control.DeleteRowAll();
+            Assert.True(grid.Rows[0].IsNewRow);
         }
 
         [Fact]

@@ -409,9 +409,10 @@ namespace CommonProcessLib.Control.DataGridViewControl
         {
             try
             {
-                // The count is taken once and index 0 is removed that many times, because each
-                // removal shifts the remaining rows up.
-                int count = target.Rows.Count;
+                // The count is taken once, without the new-row line that cannot be removed, and
+                // index 0 is removed that many times, because each removal shifts the remaining
+                // rows up.
+                int count = target.Rows.Count - (target.NewRowIndex >= 0 ? 1 : 0);
                 for (int i = 0; i < count; i++)
                 {
                     target.Rows.RemoveAt(0);
@@ -498,8 +499,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
                 if (addData.Length > target.Columns.Count) return -1;
                 // The row is added empty first. SetDataForRow then fills its combo lists before
                 // the values are written.
-                target.Rows.Add();
-                int rowIndex = target.Rows.Count - 1;
+                int rowIndex = target.Rows.Add();
                 SetDataForRow(rowIndex, addData);
                 // Returns the row count after adding, not the index of the new row.
                 return target.Rows.Count;
@@ -641,6 +641,8 @@ namespace CommonProcessLib.Control.DataGridViewControl
 
                     DataTable dt = null;
                     if (data.dt != null) dt = data.dt.Copy();//nullの場合が怖くて付けてしまった
+                    // An entry without a table leaves that cell's list as it is.
+                    if (dt == null) continue;
                     Object vals = addData[data.colIndex];
 
                     bool IsFindFlg = false;
