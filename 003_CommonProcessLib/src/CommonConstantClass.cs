@@ -344,7 +344,7 @@ namespace CommonProcessLib
 			finally
 			{
 				//閉じる
-				sr.Close();
+				if (sr != null) sr.Close();
 			}
 
 			//指定した文字列が含まれているか検査

@@ -44,6 +44,7 @@ namespace CommonProcessLib
             if (res == DialogResult.OK)
                 FileName = saveFileDialog1.FileName;
             // FileName is changed only on OK; when cancelled, the caller's value is kept.
+            saveFileDialog1.Dispose();
             return res;
         }
 
@@ -63,8 +64,8 @@ namespace CommonProcessLib
             openFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
             //フィルター
             openFileDialog.Filter = @"Excelファイル(*.xls)|*.xls;";
-            // The filter has only one entry, and here the index is 2.
-            openFileDialog.FilterIndex = 2;
+            // The filter has only one entry, which index 1 selects.
+            openFileDialog.FilterIndex = 1;
             //タイトル
             openFileDialog.Title = "開くファイルを選択してください";
             //ダイアログを開く際に現在のディレクトリを復元するか
@@ -80,6 +81,7 @@ namespace CommonProcessLib
             if (res == DialogResult.OK)
                 FileName = openFileDialog.FileName;
             // FileName is changed only on OK; when cancelled, the caller's value is kept.
+            openFileDialog.Dispose();
             return res;
         }
     }

@@ -242,15 +242,15 @@ namespace CommonProcessLib.ExcelOutput
             {
                 // Turns off the delete confirmation prompt so Delete does not wait for the user.
                 // If Delete throws, alerts stay off because they are not restored in finally.
+                bool displayAlerts = app.DisplayAlerts;
                 app.DisplayAlerts =  false;
 
                 Excel.Worksheet dload = ((Excel.Worksheet)book.Sheets[Name]);
                 dload.Delete();
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(dload);
 
-                // This sets alerts back to true, not to the IsDisplayAlerts value given at
-                // construction.
-                app.DisplayAlerts =  true;
+                // This sets alerts back to the setting found above.
+                app.DisplayAlerts =  displayAlerts;
             }
             catch (Exception e)
             {

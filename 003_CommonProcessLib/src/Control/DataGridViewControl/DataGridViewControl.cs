@@ -210,6 +210,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
                         // ラベル
                         if (dt.Columns.Count == 1)
                         {
+                            combboBoxColumn.Items.Clear();
                             for (int idx = 0; idx < dt.Rows.Count; idx++)
                             {
                                 DataRow row = dt.Rows[idx];
@@ -631,19 +632,18 @@ namespace CommonProcessLib.Control.DataGridViewControl
         {
             try
             {
-                // addData must reach every colIndex in controlDataList. A shorter array throws
-                // here.
+                // A colIndex past the end of a shorter addData counts as a null value.
                 foreach (DataGridViewControlData data in controlDataList)
                 {
                     // A null value in a column that is not Isindispensable leaves that cell's list
                     // untouched.
-                    if (addData[data.colIndex] == null && data.Isindispensable == false) continue; //万が一nullを受け付けたくない行のみ処理を実行
+                    if ((data.colIndex >= addData.Length || addData[data.colIndex] == null) && data.Isindispensable == false) continue; //万が一nullを受け付けたくない行のみ処理を実行
 
                     DataTable dt = null;
                     if (data.dt != null) dt = data.dt.Copy();//nullの場合が怖くて付けてしまった
                     // An entry without a table leaves that cell's list as it is.
                     if (dt == null) continue;
-                    Object vals = addData[data.colIndex];
+                    Object vals = data.colIndex < addData.Length ? addData[data.colIndex] : null;
 
                     bool IsFindFlg = false;
                     if (vals != null)
@@ -857,7 +857,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
             {
                 int selectCOlIndex, i;
                 // The parameter target is the new entry. this.target is the grid.
-                if (target == null || target.colIndex > this.target.ColumnCount)
+                if (target == null || target.colIndex >= this.target.ColumnCount)
                 {
                     return false;
                 }

@@ -241,8 +241,8 @@ namespace CommonProcessLib.DirectDbAccess.process
             }
             finally
             { 
-                // If the constructor or Open throws, conn may still be null here.
-                conn.Close();
+                // If the constructor throws, conn is still null here.
+                if (conn != null) conn.Close();
                 conn = null;
             }
 
