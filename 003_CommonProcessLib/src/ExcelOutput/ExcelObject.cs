@@ -31,7 +31,16 @@ namespace CommonProcessLib.ExcelOutput
             app.Visible = IsVisible;
             app.DisplayAlerts = IsDisplayAlerts;
             books = app.Workbooks;
-            FileOpen(filePath);
+            try
+            {
+                FileOpen(filePath);
+            }
+            catch (Exception)
+            {
+                // A file that can't be opened releases the Excel just started before the error goes on.
+                Release();
+                throw;
+            }
             // Excel sheet indexes start at 1, so this picks the first sheet.
             activateSheet = ((Excel.Worksheet)book.Sheets[1]);
         }
