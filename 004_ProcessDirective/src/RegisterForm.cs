@@ -125,7 +125,7 @@ namespace ProcessDirective
 
                 // Fills the suggested next instruction number; the number actually saved is read
                 // from txtDrctvNo.
-                txtNewDirectiveNo.Text = getNewestDirectionNo().ToString();
+                txtNewDirectiveNo.Text = getNewestDirectionNo();
 
                 //得意先取得(リスト)
                 cmbClient.Create(Client.GetDatasFor取引有りフリガナ昇順().ToArray());
@@ -181,9 +181,9 @@ namespace ProcessDirective
                 cmbctctPerson.Create(ClientPersonInCharge.GetDatas().ToArray());
                 cmbctctPerson.ItemSelect();
 
-                //受注注日初期値入力
+                //受注日初期値入力
                 dtpOrderDay.Value = DateTime.Now;
-                //納入受日初期値入力
+                //納入日初期値入力
                 dtpDeliveryDay.Value = DateTime.Now;
 
                 //ロードエモーダル完了
@@ -265,9 +265,9 @@ namespace ProcessDirective
                 #region 入力チェック
                 #region 出荷予定時刻用入力チェック
 
-                // "  :" is how the masked time box reads when nothing was typed, so an empty time
+                // DEFAULT_Time is how the masked time box reads when nothing was typed, so an empty time
                 // skips validation. Only a partly or wrongly filled time is rejected.
-                if (mskTxtDelTime.Text != "  :")
+                if (mskTxtDelTime.Text != DEFAULT_Time)
                 {
                     object ob = mskTxtDelTime.ValidateText();
                     // ValidateText returns null when the text cannot be parsed as the mask's
@@ -469,19 +469,18 @@ namespace ProcessDirective
                 }
 
 
-                // Despite its name this flag is true when the typed name was found. Matching is on
-                // the full name text, so a partial or differently spaced name fails.
-                bool notExistsFlag = false;
+                // Matching is on the full name text, so a partial or differently spaced name fails.
+                bool existsFlag = false;
                 //入力された値が存在するものか成程度確認
                 for (int i = 0; i < staffDatas.Count; i++)
                 {
                     if (cmbOperate.Text == staffDatas[i].氏名)
                     {
-                        notExistsFlag = true;
+                        existsFlag = true;
                         break;
                     }
                 }
-                if (!notExistsFlag)
+                if (!existsFlag)
                 {
                     string message = "入力された営業担当者は存在しません。";
                     MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
@@ -758,7 +757,7 @@ namespace ProcessDirective
                 List<顧客担当者マスターTableDataSetType> postedData;
                 // The contact list is narrowed to the chosen client; phone and email are cleared
                 // because they belonged to the previous contact.
-                postedData = postedData = CommonProcessLib.Process.ClientPersonInCharge.GetData(clientId.Value);
+                postedData = CommonProcessLib.Process.ClientPersonInCharge.GetData(clientId.Value);
 
                 cmbctctPerson.Clear();
                 cmbctctPerson.Create(postedData.ToArray());
@@ -898,9 +897,9 @@ namespace ProcessDirective
                 }
 
                 //選択された顧客に所属するメーカーが存在する前提でリストを作成し動的にメーカーCombo作成･更新
-                var uniqueMakerName = CommonProcessLib.Process.Manufacturer.GetNameData(clientId.Value, cmbMaker.Text);
+                var makerUnits = CommonProcessLib.Process.Manufacturer.GetNameData(clientId.Value, cmbMaker.Text);
 
-                cmbMakerUnit.Create(uniqueMakerName.ToArray()); //データ作成
+                cmbMakerUnit.Create(makerUnits.ToArray()); //データ作成
                 // cmbMakerText is updated only after a successful rebuild; when no client is
                 // selected it stays unchanged, so the same maker text is processed again once a
                 // client is chosen.
@@ -1026,7 +1025,7 @@ namespace ProcessDirective
             }
 
             setInitGrid(0);
-            txtNewDirectiveNo.Text = getNewestDirectionNo().ToString();
+            txtNewDirectiveNo.Text = getNewestDirectionNo();
         }
         #endregion
 
