@@ -200,31 +200,31 @@ namespace SalesInput
 
                 _searchData.InstructionsNum = row["指示書番号"].ToString();
 
-                List<DataRow> ListEstimate = new List<DataRow>();
+                List<DataRow> ListEstimate;
 
                 #region 見積取得す
                 // 指示書番号 is a comma-separated list, e.g. "A1,B2" gives two keys. An empty value
                 // still gives one empty element.
-                string[] temp = _searchData.InstructionsNum.Split(',');
+                string[] instructionsNums = _searchData.InstructionsNum.Split(',');
 
-                ListEstimate = get見積データ関係For指示書番号(dba, temp);
+                ListEstimate = get見積データ関係For指示書番号(dba, instructionsNums);
 
                 if (ListEstimate.Count != 0)
                 {
                     string Memo = string.Empty;
 
-                    string MemoNum = string.Empty;
+                    string costQuoteNo = string.Empty;
 
-                    foreach (DataRow row1 in ListEstimate)
+                    foreach (DataRow estimateRow in ListEstimate)
                     {
                         #region 備考
 
                         // Memos are joined one per line, and repeats are skipped by substring
                         // match. A memo contained in an earlier one is dropped too. An empty memo
                         // gives IndexOf 0, so it is never appended.
-                        if (Memo.IndexOf(row1["売上連絡用メモ"].ToString()) == -1)
+                        if (Memo.IndexOf(estimateRow["売上連絡用メモ"].ToString()) == -1)
                         {
-                            Memo += row1["売上連絡用メモ"].ToString();
+                            Memo += estimateRow["売上連絡用メモ"].ToString();
 
                             Memo += Environment.NewLine;
 
@@ -235,22 +235,22 @@ namespace SalesInput
 
                         // Estimate numbers from every row and every 見積書 column go into one
                         // accumulated string.
-                        MemoNum = setDataRowData(row1, "見積番号", MemoNum);
+                        costQuoteNo = setDataRowData(estimateRow, "見積番号", costQuoteNo);
 
-                        MemoNum = setDataRowData(row1, "見積書1no", MemoNum);
+                        costQuoteNo = setDataRowData(estimateRow, "見積書1no", costQuoteNo);
 
-                        MemoNum = setDataRowData(row1, "見積書2no", MemoNum);
+                        costQuoteNo = setDataRowData(estimateRow, "見積書2no", costQuoteNo);
 
-                        MemoNum = setDataRowData(row1, "見積書3no", MemoNum);
+                        costQuoteNo = setDataRowData(estimateRow, "見積書3no", costQuoteNo);
 
-                        MemoNum = setDataRowData(row1, "見積書4no", MemoNum);
+                        costQuoteNo = setDataRowData(estimateRow, "見積書4no", costQuoteNo);
 
                         #endregion 見積書番号
                     }
 
                     _searchData.ProcessMemo = Memo;
 
-                    _searchData.CostQuoteNo = MemoNum;
+                    _searchData.CostQuoteNo = costQuoteNo;
 
                 }
                 #endregion 見積日を初期取得する
@@ -273,11 +273,11 @@ namespace SalesInput
           
                 #region 請求日が入力されているか判定
 
-                DateTime bisTime;
+                DateTime billingTime;
 
-                if (DateTime.TryParse(row["請求日"].ToString(), out bisTime))
+                if (DateTime.TryParse(row["請求日"].ToString(), out billingTime))
                 {
-                    _searchData.BillingDate = bisTime;
+                    _searchData.BillingDate = billingTime;
                 }
                 #endregion 請求日が入力されているか判定
 
@@ -390,41 +390,39 @@ namespace SalesInput
 
                 _SalesListDatas = new List<SalesInputData>();
 
-                foreach (DataRow row1 in SalesUriageTable)
+                foreach (DataRow lineRow in SalesUriageTable)
                 {
-                    SalesInputData salesData = new SalesInputData();
-
-                    salesData = setSalesInputData(row1);
+                    SalesInputData salesData = setSalesInputData(lineRow);
 
                     // Process names come from the detail master only for lines with a 売上詳細id, and
                     // only from its first row.
                     if (salesData.SalesDetailsID.HasValue)
                     {
 
-                        DataRowCollection SAlesDetailst = dba.Selec売上詳細マスターFor売上詳細id(salesData.SalesDetailsID.Value);
+                        DataRowCollection salesDetails = dba.Selec売上詳細マスターFor売上詳細id(salesData.SalesDetailsID.Value);
 
-                        if (SAlesDetailst.Count > 0)
+                        if (salesDetails.Count > 0)
                         {
 
-                            DataRow Detailjob = SAlesDetailst[0];
+                            DataRow salesDetail = salesDetails[0];
 
-                            salesData.ProcessName = Detailjob["工程"].ToString();
+                            salesData.ProcessName = salesDetail["工程"].ToString();
 
-                            int Process;
+                            int processDetailsNo;
 
-                            if (int.TryParse(Detailjob["工程詳細no"].ToString(), out Process))
+                            if (int.TryParse(salesDetail["工程詳細no"].ToString(), out processDetailsNo))
                             {
-                                salesData.ProcessDetailsNo = Process;
+                                salesData.ProcessDetailsNo = processDetailsNo;
                             }
 
-                            salesData.ProcessMoreName = Detailjob["工程詳細"].ToString();
+                            salesData.ProcessMoreName = salesDetail["工程詳細"].ToString();
 
 
-                            int jobID;
+                            int earningsID;
 
-                            if (int.TryParse(Detailjob["売上id"].ToString(), out jobID))
+                            if (int.TryParse(salesDetail["売上id"].ToString(), out earningsID))
                             {
-                                salesData.EarningsID = jobID;
+                                salesData.EarningsID = earningsID;
                             }
                         }
                     }
@@ -565,8 +563,8 @@ namespace SalesInput
                 // The menu items are reached by index: 0 is copy and 1 is paste, so reordering the
                 // menu changes the handlers.
                 cms_gridMenu.Opened += cms_gridMenu_Opened;
-                cms_gridMenu.Items[0].Click += new EventHandler(DailyReportDataGridViewControl_CopyClick);
-                cms_gridMenu.Items[1].Click += new EventHandler(DailyReportDataGridViewControl_PasteClick);
+                cms_gridMenu.Items[0].Click += new EventHandler(cms_CopyMenu_Click);
+                cms_gridMenu.Items[1].Click += new EventHandler(cms_PasteMenu_Click);
 
 
                 setGridmenu();
@@ -578,7 +576,6 @@ namespace SalesInput
 
 
                 int num;
-                bool isNum;
                 DataRow Dr;
                 foreach (SalesInputData p in _SalesListDatas)
                 {
@@ -587,8 +584,7 @@ namespace SalesInput
                     // looked up under OtherCode instead.
                     if (!string.IsNullOrEmpty(p.MoreContent))
                     {
-                        isNum = int.TryParse(p.MoreContent, out num);
-                        if (!isNum)
+                        if (!int.TryParse(p.MoreContent, out num))
                         {
                             num = OtherCode;
                         }
@@ -763,7 +759,7 @@ namespace SalesInput
             // This needs BillingNo to have a value, as in ShowDialog. The combo is selected by its
             // Id, and the text box shows the same number.
             cmb_Billing.ItemSelect(_searchData.BillingNo.Value.ToString());
-            txb_Billing.Text = _searchData.BillingNo.Value.ToString(); ;
+            txb_Billing.Text = _searchData.BillingNo.Value.ToString();
 
 
             //請求データの取得
@@ -818,7 +814,7 @@ namespace SalesInput
 
             // 0 means yen, and any other flag means dollars, matching _isRate where true is
             // dollars.
-            if (_searchData.CurrencyFlag == 0)
+            if (_searchData.CurrencyFlag == (int)CommonConstantClass.CurrencyFlag.円)
             {
                 rbn_En.Checked = true;
             }
@@ -929,7 +925,7 @@ namespace SalesInput
                 {
                     c = new CustomComboBoxItemType(r["得意先コード"].ToString(), r["会社名"].ToString());
                     // _Code holds 顧客id, which is what slips store. The display Id is 得意先コード.
-                    c._Code = (r["顧客id"].ToString());
+                    c._Code = r["顧客id"].ToString();
                                        
                     cmb_CustomerName.Items.Add(c);
                 }
@@ -943,9 +939,9 @@ namespace SalesInput
 
                 #endregion 顧客
             }
-            catch (Exception Query)
+            catch (Exception f)
             {
-                MessageBox.Show(Query.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(f.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             finally
             {
@@ -1024,7 +1020,7 @@ namespace SalesInput
         /// <summary>
         /// 選ばれた明細行を上から順に控える
         /// </summary>
-        private void DailyReportDataGridViewControl_CopyClick(object sender, EventArgs e)
+        private void cms_CopyMenu_Click(object sender, EventArgs e)
         {
             try
             {
@@ -1044,7 +1040,7 @@ namespace SalesInput
         /// <summary>
         /// 控えた明細を、この伝票の新しい明細(詳細番号は続き番号)として伝票とグリッドの最後に加える
         /// </summary>
-        private void DailyReportDataGridViewControl_PasteClick(object sender, EventArgs e)
+        private void cms_PasteMenu_Click(object sender, EventArgs e)
         {
             try
             {
