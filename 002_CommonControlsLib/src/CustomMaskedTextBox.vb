@@ -883,16 +883,16 @@ Namespace Controls
         ''' <returns>String分</returns>
         Public Shared Function GetString(ByVal aValue As Double, ByVal aFloatOffset As Short, ByVal aFractionProcessingKind As IFractionProcessingKind.FractionProcessingKind) As String
             Try
-                Dim _Text As Double = OriginalMath.FractionProcessing(aValue, aFloatOffset, aFractionProcessingKind)
+                Dim _processedValue As Double = OriginalMath.FractionProcessing(aValue, aFloatOffset, aFractionProcessingKind)
                 ' FractionProcessing has already cut the decimals, so "0" shows no fraction and
                 ' the padded pattern always shows exactly aFloatOffset digits: 3.1 with two places
                 ' gives "3.10". No thousands separators are added here, because SetComma does
                 ' that.
                 If aFloatOffset = 0 Then
-                    Return _Text.ToString("0")
+                    Return _processedValue.ToString("0")
                 Else
                     '第一少数以下の表示形式を設定
-                    Return _Text.ToString("0." & New String("0"c, aFloatOffset))
+                    Return _processedValue.ToString("0." & New String("0"c, aFloatOffset))
                 End If
                 '例外発生時のエラーハンドリング
             Catch ex As Exception

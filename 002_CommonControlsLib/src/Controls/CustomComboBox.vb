@@ -168,7 +168,7 @@ Public Class CustomComboBox
             Dim setData As CustomComboBoxItemType
             For Each item As CustomComboBoxItemType In aSetDatas
                 'アイテム作成。
-                setData = DirectCast(item, CustomComboBoxItemType)
+                setData = item
                 'アイテムのコレクションへ追加。
                 Items.Add(setData)
             Next
