@@ -340,15 +340,15 @@ namespace CommonProcessLib.Process
 		/// <summary>
 		/// 業務データ削除
 		/// </summary>
-		/// <param name="data">業務ID</param>
+		/// <param name="業務ID">業務ID</param>
 		/// <returns></returns>
-		public static bool DeleteData(int data)
+		public static bool DeleteData(int 業務ID)
 		{
 			try
 			{
 				業務マスターTableAccessor accessor = new 業務マスターTableAccessor(Globals.Accessor.Db.PostgreSQL);
 
-				int result = accessor.DeleteByKey(data);
+				int result = accessor.DeleteByKey(業務ID);
 				// Only -1 is treated as failure, so deleting an ID that does not exist still
 				// returns true.
 				if (result == -1)

@@ -284,9 +284,9 @@ namespace CommonProcessLib.Process
                     return false;
                 }
                 メーカーマスターTableAccessor accessor = new メーカーマスターTableAccessor(CommonClassLib.Globals.Accessor.Db.PostgreSQL);
-                int imageCount = accessor.Insert(data);
+                int result = accessor.Insert(data);
                 // Only -1 counts as failure; any other count, including 0, returns true.
-                if (imageCount == -1)
+                if (result == -1)
                 {
                     throw (new Exception(string.Format("{0}からメーカー情報の登録に失敗しました。",
                         "メーカーマスター")));
@@ -310,9 +310,9 @@ namespace CommonProcessLib.Process
             try
             {
                 メーカーマスターTableAccessor accessor = new メーカーマスターTableAccessor(CommonClassLib.Globals.Accessor.Db.PostgreSQL);
-                int imageCount = accessor.DeleteByKey(kokyakuId, makerId);
+                int result = accessor.DeleteByKey(kokyakuId, makerId);
                 // A count of 0 rows deleted is still reported as success.
-                if (imageCount == -1)
+                if (result == -1)
                 {
                     throw (new Exception(string.Format("{0}からメーカー情報の削除に失敗しました。",
                         "メーカーマスター")));

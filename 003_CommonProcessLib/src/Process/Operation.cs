@@ -370,14 +370,14 @@ namespace CommonProcessLib.Process
 		{
 			// Builds the names in 工程ARRAY order, which is ascending ID order, so a name's index
 			// plus one is its ID.
-			List<string> Dirctory = new List<string>();
+			List<string> 工程NameList = new List<string>();
 			try
 			{
 				foreach (var 工程 in 工程ARRAY)
 				{
-					Dirctory.Add(工程.工程);
+					工程NameList.Add(工程.工程);
 				}
-				return Dirctory;
+				return 工程NameList;
 			}
 			catch (Exception ex)
 			{
@@ -387,7 +387,7 @@ namespace CommonProcessLib.Process
 			{
 				// Clearing the local in finally does not affect the caller, because the list
 				// reference has already been taken as the return value.
-				Dirctory = null;
+				工程NameList = null;
 			}
 		}
 
@@ -399,7 +399,7 @@ namespace CommonProcessLib.Process
 		{
 			// An unlisted 線種CD, such as "09", or a null code matches no case and returns an empty
 			// list, not null.
-			List<string> Dirctory = new List<string>();
+			List<string> 工程NameList = new List<string>();
 			try
 			{
 				switch (線種CD)
@@ -414,49 +414,49 @@ namespace CommonProcessLib.Process
 							// without gaps. For example, ID 9 reads 工程ARRAY[8]. Reordering or
 							// removing an entry from 工程ARRAY would return the wrong names or throw
 							// IndexOutOfRangeException.
-							Dirctory.Add(工程ARRAY[i-1].工程);
+							工程NameList.Add(工程ARRAY[i-1].工程);
 						}
 						break;
 					case "03":
 						foreach (int i in 線種03Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 					case "04":
 						foreach (int i in 線種04Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 					case "05":
 					case "06":
 						foreach (int i in 線種05Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 					case "07":
 						foreach (int i in 線種07Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 					case "08":
 						foreach (int i in 線種08Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 					case "10":
 						foreach (int i in 線種10Array)
 						{
-							Dirctory.Add(工程ARRAY[i - 1].工程);
+							工程NameList.Add(工程ARRAY[i - 1].工程);
 						}
 						break;
 
 				}
-				return Dirctory;
+				return 工程NameList;
 			}
 			catch (Exception ex)
 			{
@@ -464,14 +464,14 @@ namespace CommonProcessLib.Process
 			}
 			finally
 			{
-				Dirctory = null;
+				工程NameList = null;
 			}
 		}
 
 		/// <summary>
 		/// ＩＤから工程名称を取得する。
 		/// </summary>
-		/// <param name="id">工程名</param>
+		/// <param name="id">工程ID</param>
 		/// <returns>工程名称</returns>
 		public static string Get工程Name(int id)
 		{
@@ -489,7 +489,7 @@ namespace CommonProcessLib.Process
 		/// <summary>
 		/// 工程名称を指定してＩＤを取得する。
 		/// </summary>
-		/// <param name="name">ＩＤ</param>
+		/// <param name="name">工程名</param>
 		/// <returns>工程ＩＤ</returns>
 		public static int GetID(string name)
 		{

@@ -26,17 +26,17 @@ namespace CommonProcessLib.Process
                 var ret = new StaffData();
 
                 // 社員マスター
-                var data = new 社員マスターTableAccessor(PostgreSQL);
+                var 社員Accessor = new 社員マスターTableAccessor(PostgreSQL);
                 // A failed query throws, but a missing row does not. With no match, the matching
                 // part of StaffData stays unset.
-                if (!data.SelectByKey(社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員マスター", 社員ID));
-                if (data.getData().Count > 0) ret.Set社員(data.getData(0));
+                if (!社員Accessor.SelectByKey(社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員マスター", 社員ID));
+                if (社員Accessor.getData().Count > 0) ret.Set社員(社員Accessor.getData(0));
 
                 // 社員情報マスター
-                var data2 = new 社員情報マスターTableAccessor(PostgreSQL);
+                var 社員情報Accessor = new 社員情報マスターTableAccessor(PostgreSQL);
                 // Both tables are read on the same connection, before the finally block closes it.
-                if (!data2.SelectByKey(社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", 社員ID));
-                if (data2.getData().Count > 0) ret.Set社員情報(data2.getData(0));
+                if (!社員情報Accessor.SelectByKey(社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", 社員ID));
+                if (社員情報Accessor.getData().Count > 0) ret.Set社員情報(社員情報Accessor.getData(0));
 
                 return ret;
             }
@@ -64,21 +64,21 @@ namespace CommonProcessLib.Process
                 var ret = new List<StaffData>();
 
                 // 社員マスター
-                var data = new 社員マスターTableAccessor(PostgreSQL);
+                var 社員Accessor = new 社員マスターTableAccessor(PostgreSQL);
                 // Several employees can share one employee number, so the result is a list, in
                 // query order.
-                if (!data.SelectBy社員番号(社員番号)) throw new Exception(string.Format("{0}から社員番号[{1}]の社員情報取得に失敗しました。", "社員マスター", 社員番号));
-                foreach (var data2 in data.getData())
+                if (!社員Accessor.SelectBy社員番号(社員番号)) throw new Exception(string.Format("{0}から社員番号[{1}]の社員情報取得に失敗しました。", "社員マスター", 社員番号));
+                foreach (var 社員 in 社員Accessor.getData())
                 {
                     var retData = new StaffData();
-                    retData.Set社員(data2);
+                    retData.Set社員(社員);
 
                     // 社員情報マスター
-                    var data3 = new 社員情報マスターTableAccessor(PostgreSQL);
+                    var 社員情報Accessor = new 社員情報マスターTableAccessor(PostgreSQL);
                     // One lookup per employee on the shared connection; if any lookup fails, the
                     // whole call throws.
-                    if (!data3.SelectByKey(data2.社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", data2.社員ID));
-                    if (data3.getData().Count > 0) retData.Set社員情報(data3.getData(0));
+                    if (!社員情報Accessor.SelectByKey(社員.社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", 社員.社員ID));
+                    if (社員情報Accessor.getData().Count > 0) retData.Set社員情報(社員情報Accessor.getData(0));
 
                     ret.Add(retData);
                 }
@@ -110,9 +110,9 @@ namespace CommonProcessLib.Process
                 var ret = new Dictionary<int, StaffData>();
 
                 // 社員マスター
-                var data = new 社員マスターTableAccessor(PostgreSQL);
-                if (!data.SelectAll()) throw new Exception(string.Format("{0}からの社員情報取得に失敗しました。", "社員マスター"));
-                foreach (var item in data.getData())
+                var 社員Accessor = new 社員マスターTableAccessor(PostgreSQL);
+                if (!社員Accessor.SelectAll()) throw new Exception(string.Format("{0}からの社員情報取得に失敗しました。", "社員マスター"));
+                foreach (var item in 社員Accessor.getData())
                 {
                     // Add throws on a duplicate ID, so the first table is expected to hold each ID
                     // once.
@@ -121,9 +121,9 @@ namespace CommonProcessLib.Process
                 }
 
                 // 社員情報マスター
-                var data2 = new 社員情報マスターTableAccessor(PostgreSQL);
-                if (!data2.SelectAll()) throw new Exception(string.Format("{0}からの社員情報取得に失敗しました。", "社員情報マスター"));
-                foreach (var item in data2.getData())
+                var 社員情報Accessor = new 社員情報マスターTableAccessor(PostgreSQL);
+                if (!社員情報Accessor.SelectAll()) throw new Exception(string.Format("{0}からの社員情報取得に失敗しました。", "社員情報マスター"));
+                foreach (var item in 社員情報Accessor.getData())
                 {
                     // An info row with no matching employee row still becomes an entry holding
                     // only its info part.
@@ -163,18 +163,18 @@ namespace CommonProcessLib.Process
                 var ret = new List<StaffData>();
 
                 // 社員マスター
-                var data = new 社員マスターTableAccessor(PostgreSQL);
+                var 社員Accessor = new 社員マスターTableAccessor(PostgreSQL);
                 // The number in this message is always empty, since no number is being searched.
-                if (!data.SelectAllWithout()) throw new Exception(string.Format("{0}から社員番号[{1}]の社員情報取得に失敗しました。", "社員マスター", ""));
-                foreach (var data2 in data.getData())
+                if (!社員Accessor.SelectAllWithout()) throw new Exception(string.Format("{0}から社員番号[{1}]の社員情報取得に失敗しました。", "社員マスター", ""));
+                foreach (var 社員 in 社員Accessor.getData())
                 {
                     var retData = new StaffData();
-                    retData.Set社員(data2);
+                    retData.Set社員(社員);
 
                     // 社員情報マスター
-                    var data3 = new 社員情報マスターTableAccessor(PostgreSQL);
-                    if (!data3.SelectByKey(data2.社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", data2.社員ID));
-                    if (data3.getData().Count > 0) retData.Set社員情報(data3.getData(0));
+                    var 社員情報Accessor = new 社員情報マスターTableAccessor(PostgreSQL);
+                    if (!社員情報Accessor.SelectByKey(社員.社員ID)) throw new Exception(string.Format("{0}から社員ID[{1}]の社員情報取得に失敗しました。", "社員情報マスター", 社員.社員ID));
+                    if (社員情報Accessor.getData().Count > 0) retData.Set社員情報(社員情報Accessor.getData(0));
 
                     ret.Add(retData);
                 }

@@ -25,8 +25,7 @@ namespace CommonProcessLib.Process
 
             if (ByteSize < 0)
             {
-                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
-                throw ex;
+                throw new ArgumentOutOfRangeException();
             }
 
             // Strings that already fit, including null or empty ones whose count is 0, are
@@ -69,14 +68,12 @@ namespace CommonProcessLib.Process
 
             if (StartValue <= 0)
             {
-                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
-                throw ex;
+                throw new ArgumentOutOfRangeException();
             }
 
             if (ByteSize < 0)
             {
-                ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException();
-                throw ex;
+                throw new ArgumentOutOfRangeException();
             }
 
             // A string that already fits within ByteSize from its first byte is returned whole,

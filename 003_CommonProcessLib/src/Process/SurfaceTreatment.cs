@@ -23,11 +23,11 @@ namespace CommonProcessLib.Process
             try
             {
                 var ret = new 表面処理マスターTableDataSetType();
-                var data = new 表面処理マスターTableAccessor(PostgreSQL);
+                var accessor = new 表面処理マスターTableAccessor(PostgreSQL);
                 // 表面処理マスター
-                if (!data.SelectByKey(表面処理ID)) throw new Exception(string.Format("{0}から表面処理ID[{1}]の表面処理情報取得に失敗しました。", "表面処理マスター", 表面処理ID));
+                if (!accessor.SelectByKey(表面処理ID)) throw new Exception(string.Format("{0}から表面処理ID[{1}]の表面処理情報取得に失敗しました。", "表面処理マスター", 表面処理ID));
                 // If the key matched no row, the empty new instance is returned.
-                if (data.getData().Count > 0) ret = data.getData(0);
+                if (accessor.getData().Count > 0) ret = accessor.getData(0);
     
                 return ret;
             }
@@ -52,10 +52,10 @@ namespace CommonProcessLib.Process
             try
             {
                 var ret = new List<表面処理マスターTableDataSetType>();
-                var data = new 表面処理マスターTableAccessor(PostgreSQL);
+                var accessor = new 表面処理マスターTableAccessor(PostgreSQL);
                 // 表面処理マスター
-                if (!data.SelectAll()) throw new Exception(string.Format("{0}からの表面処理情報取得に失敗しました。", "表面処理マスター"));
-                if (data.getData().Count > 0) ret = data.getData();
+                if (!accessor.SelectAll()) throw new Exception(string.Format("{0}からの表面処理情報取得に失敗しました。", "表面処理マスター"));
+                if (accessor.getData().Count > 0) ret = accessor.getData();
 
                 return ret;
             }
@@ -80,10 +80,10 @@ namespace CommonProcessLib.Process
             try
             {
                 var ret = new List<表面処理マスターTableDataSetType>();
-                var data = new 表面処理マスターTableAccessor(PostgreSQL);
+                var accessor = new 表面処理マスターTableAccessor(PostgreSQL);
                 // 表面処理マスター
-                if (!data.SelectAll()) throw new Exception(string.Format("{0}からの表面処理情報取得に失敗しました。", "表面処理マスター"));
-                if (data.getData().Count > 0) ret = data.getData();
+                if (!accessor.SelectAll()) throw new Exception(string.Format("{0}からの表面処理情報取得に失敗しました。", "表面処理マスター"));
+                if (accessor.getData().Count > 0) ret = accessor.getData();
 
                 return ret;
             }
@@ -109,8 +109,8 @@ namespace CommonProcessLib.Process
                     // 保存なし
                     return false;
                 }
-                var acce = new 表面処理マスターTableAccessor(PostgreSQL);
-                int ret = acce.Insert(data);
+                var accessor = new 表面処理マスターTableAccessor(PostgreSQL);
+                int ret = accessor.Insert(data);
                 // The accessor signals failure with -1, which becomes an exception; any other
                 // count counts as success.
                 if (ret == -1) { throw new Exception(string.Format("{0}から表面処理情報の登録に失敗しました。", "表面処理マスター")); }

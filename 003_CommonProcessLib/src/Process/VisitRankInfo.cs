@@ -25,11 +25,11 @@ namespace CommonProcessLib.Process
             try
             {
                 var ret = new 訪問ランクマスターTableDataSetType();
-                var data = new 訪問ランクマスターTableAccessor(PostgreSQL);
+                var accessor = new 訪問ランクマスターTableAccessor(PostgreSQL);
                 // 訪問ランクマスター
-                if (!data.SelectByKey(訪問ランクID)) throw new Exception(string.Format("{0}から訪問ランクID[{1}]の訪問ランク情報取得に失敗しました。", "訪問ランクマスター", 訪問ランクID));
+                if (!accessor.SelectByKey(訪問ランクID)) throw new Exception(string.Format("{0}から訪問ランクID[{1}]の訪問ランク情報取得に失敗しました。", "訪問ランクマスター", 訪問ランクID));
                 // If the key matched no row, the empty new instance is returned instead of null.
-                if (data.getData().Count > 0) ret = data.getData(0);
+                if (accessor.getData().Count > 0) ret = accessor.getData(0);
 
                 return ret;
             }
@@ -55,10 +55,10 @@ namespace CommonProcessLib.Process
             try
             {
                 var ret = new 訪問ランクマスターTableDataSetType();
-                var data = new 訪問ランクマスターTableAccessor(PostgreSQL);
+                var accessor = new 訪問ランクマスターTableAccessor(PostgreSQL);
                 // 訪問ランクマスター
-                if (!data.SelectByKey(訪問ランクID)) throw new Exception(string.Format("{0}から訪問ランクID[{1}]の訪問ランク情報取得に失敗しました。", "訪問ランクマスター", 訪問ランクID));
-                if (data.getData().Count > 0) ret = data.getData(0);
+                if (!accessor.SelectByKey(訪問ランクID)) throw new Exception(string.Format("{0}から訪問ランクID[{1}]の訪問ランク情報取得に失敗しました。", "訪問ランクマスター", 訪問ランクID));
+                if (accessor.getData().Count > 0) ret = accessor.getData(0);
 
                 return ret;
             }
@@ -78,18 +78,18 @@ namespace CommonProcessLib.Process
 
             try
             {
-                var ret2 = new List<訪問ランクマスターTableDataSetType>();
-                var data = new 訪問ランクマスターTableAccessor(PostgreSQL);
+                var ret = new List<訪問ランクマスターTableDataSetType>();
+                var accessor = new 訪問ランクマスターTableAccessor(PostgreSQL);
                 // 訪問ランクマスター
-                if (!data.SelectAll()) throw new Exception(string.Format("{0}からの訪問ランク情報取得に失敗しました。", "訪問ランクマスター"));
-                if (data.getData().Count > 0)
+                if (!accessor.SelectAll()) throw new Exception(string.Format("{0}からの訪問ランク情報取得に失敗しました。", "訪問ランクマスター"));
+                if (accessor.getData().Count > 0)
                 {
                     // The accessor's own list is returned; with no rows a fresh empty list comes
                     // back instead.
-                    ret2 = data.getData();
+                    ret = accessor.getData();
                 }
 
-                return ret2;
+                return ret;
             }
             catch (Exception ex)
             {

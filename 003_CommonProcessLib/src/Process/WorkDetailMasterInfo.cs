@@ -113,16 +113,16 @@ namespace CommonProcessLib.Process
 		/// <summary>
 		/// 業務詳細情報を削除する。
 		/// </summary>
-		/// <param name="data">業務ID</param>
+		/// <param name="業務ID">業務ID</param>
 		/// <returns>成功：true 失敗：エラー</returns>
-		public static bool DeleteData(int data)
+		public static bool DeleteData(int 業務ID)
 		{
 			try
 			{
 				// This relies on a connection the caller has already opened. The argument is
 				// passed to DeleteByKey as the key.
 				業務詳細マスターTableAccessor 業務詳細マスターTableAccessor = new 業務詳細マスターTableAccessor(Accessor.Db.PostgreSQL);
-				int ret = 業務詳細マスターTableAccessor.DeleteByKey(data);
+				int ret = 業務詳細マスターTableAccessor.DeleteByKey(業務ID);
 				// Only -1 counts as failure, so deleting a key that matches no rows still returns
 				// true.
 				if (ret == -1)

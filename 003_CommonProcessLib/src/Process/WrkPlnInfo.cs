@@ -122,9 +122,8 @@ namespace CommonProcessLib.Process
             {
                 List<作業予定設定テーブルTableDataSetType> Datas = new List<作業予定設定テーブルTableDataSetType>();
                 作業予定設定テーブルTableAccessor accessor = new 作業予定設定テーブルTableAccessor(PostgreSQL);
-                // SelectAll is called through the base accessor type. The failure message names
-                // the table but no employee.
-                if (((CommonClassLib.Accessor.Db.DbTableAccessor<作業予定設定テーブルTableDataSetType>)accessor).SelectAll() == false)
+                // The failure message names the table but no employee.
+                if (accessor.SelectAll() == false)
                 {
                     throw new Exception(string.Format("{0}からの作業予定設定テーブル情報取得に失敗しました。", "作業予定設定テーブル"));
                 }

@@ -5,7 +5,7 @@ using CommonClassLib.Types.Db.Tables.PostgreSQL;
 namespace CommonProcessLib.Types
 {
 	/// <summary>
-	/// 得意先担当者の型（TableDataCsSet 型)を、BindindSource　のDataSourceに指定する場合に使用するクラス
+	/// 得意先担当者の型（TableDataSetType 型)を、BindingSource　のDataSourceに指定する場合に使用するクラス
 	/// </summary>
 	public class ClientPersonInChargeData : IDisposable
 	{
