@@ -272,8 +272,7 @@ namespace CommonProcessLib
 			//vbNarrow 
 			//指定した文字列の全幅文字が (通常は、アジア言語の2バイト文字) を半角文字 (1 バイトの文字) に変換するためにします。 
 			//この値は、FullWidth と GetPhoneticInfo を除外している場合は、適用されます。
-			string nStr = Microsoft.VisualBasic.Strings.StrConv(text, Microsoft.VisualBasic.VbStrConv.Narrow | Microsoft.VisualBasic.VbStrConv.Katakana, 1041);
-			return nStr;
+			return Microsoft.VisualBasic.Strings.StrConv(text, Microsoft.VisualBasic.VbStrConv.Narrow | Microsoft.VisualBasic.VbStrConv.Katakana, 1041);
 		}
 
 		/// <summary>
@@ -287,10 +286,7 @@ namespace CommonProcessLib
 			// Every call creates a new Excel instance, so Excel must be installed on the machine
 			// running this.
 			Excel.Application excel = new Excel.Application();
-			string sStr = text;
-			string yomi = string.Empty;
-			yomi = excel.GetPhonetic(sStr);
-			return yomi;
+			return excel.GetPhonetic(text);
 		}
 
 		/// <summary>

@@ -19,32 +19,32 @@ namespace CommonProcessLib
         /// <remarks>選択したファイルパスはFileName引数の指すアドレスに格納される</remarks>
         public static DialogResult showSaveFileDialog(ref string FileName, string newFileName, string Filter)
         {
-            var saveFileDialog1 = new SaveFileDialog();
+            var saveFileDialog = new SaveFileDialog();
             
             //ファイル名
-            saveFileDialog1.FileName = newFileName;
+            saveFileDialog.FileName = newFileName;
             //ディレクトリ
-            saveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
+            saveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
             //フィルター
-            saveFileDialog1.Filter = Filter;
+            saveFileDialog.Filter = Filter;
             // The filter index is one-based, so 1 selects the first entry of the filter passed in.
-            saveFileDialog1.FilterIndex = 1;
+            saveFileDialog.FilterIndex = 1;
             //タイトル
-            saveFileDialog1.Title = "保存先のファイルを選択してください";
+            saveFileDialog.Title = "保存先のファイルを選択してください";
             //ダイアログを開く際に現在のディレクトリを復元するか
-            saveFileDialog1.RestoreDirectory = true;
+            saveFileDialog.RestoreDirectory = true;
             //同じファイル名の存在するファイルを保存しようとしたときに警告するか
-            saveFileDialog1.OverwritePrompt = true;
+            saveFileDialog.OverwritePrompt = true;
             //存在しないパスが指定されたとき警告を表示するか
-            saveFileDialog1.CheckPathExists = true;
+            saveFileDialog.CheckPathExists = true;
 
             //ダイアログを表示する
-            var res = saveFileDialog1.ShowDialog();
+            var res = saveFileDialog.ShowDialog();
             //ダイアログの選択結果が「OK」だったら「TRUE」
             if (res == DialogResult.OK)
-                FileName = saveFileDialog1.FileName;
+                FileName = saveFileDialog.FileName;
             // FileName is changed only on OK; when cancelled, the caller's value is kept.
-            saveFileDialog1.Dispose();
+            saveFileDialog.Dispose();
             return res;
         }
 
@@ -70,9 +70,9 @@ namespace CommonProcessLib
             openFileDialog.Title = "開くファイルを選択してください";
             //ダイアログを開く際に現在のディレクトリを復元するか
             openFileDialog.RestoreDirectory = true;
-            //存在しないパスが指定されたとき警告を表示するか
-            openFileDialog.CheckFileExists = true;
             // CheckFileExists makes the dialog refuse names of files that do not exist.
+            openFileDialog.CheckFileExists = true;
+            //存在しないパスが指定されたとき警告を表示するか
             openFileDialog.CheckPathExists = true;
 
             //ダイアログを表示する

@@ -353,8 +353,7 @@ namespace CommonProcessLib.Check
                     break;
                 default:
                     // Any value outside the enum throws before a message box opens.
-                    var ex = new ArgumentException();
-                    throw ex;
+                    throw new ArgumentException();
             }
             // The product name is the caption, and the dialog blocks until the user closes it.
             MessageBox.Show(message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);

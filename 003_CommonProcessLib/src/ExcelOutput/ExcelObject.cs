@@ -217,16 +217,15 @@ namespace CommonProcessLib.ExcelOutput
         /// セルに値をセット
         /// </summary>
         /// <param name="Text">セット文字列</param>
-        public void SetTextForRange(int Point_X, int Point_Y, int Size_Width, int Size_Height, string Text)
+        public void SetTextForRange(int Point_X, int Point_Y, int End_X, int End_Y, string Text)
         {
             try
             {
                 Excel.Range range;
 
                 Excel.Range cell = activateSheet.Cells;
-                // Despite the names, Size_Width and Size_Height are used as the end column and end
-                // row, not as counts. For example, (2,3,5,4) covers B3:E4.
-                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[Size_Height, Size_Width]);
+                // For example, (2,3,5,4) covers B3:E4.
+                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[End_Y, End_X]);
                 range.Value2 = Text;
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(cell);
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(range);
@@ -254,9 +253,9 @@ namespace CommonProcessLib.ExcelOutput
                 bool displayAlerts = app.DisplayAlerts;
                 app.DisplayAlerts =  false;
 
-                Excel.Worksheet dload = ((Excel.Worksheet)book.Sheets[Name]);
-                dload.Delete();
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(dload);
+                Excel.Worksheet sheet = ((Excel.Worksheet)book.Sheets[Name]);
+                sheet.Delete();
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(sheet);
 
                 // This sets alerts back to the setting found above.
                 app.DisplayAlerts =  displayAlerts;
@@ -313,17 +312,16 @@ namespace CommonProcessLib.ExcelOutput
         /// </summary>
         /// <param name="Point_X">開始列番号</param>
         /// <param name="Point_Y">開始行番号</param>
-        /// <param name="Size_Width">列数</param>
-        /// <param name="Size_Height">行数</param>
-        public void SetLine(int Point_X, int Point_Y, int Size_Width, int Size_Height)
+        /// <param name="End_X">終了列番号</param>
+        /// <param name="End_Y">終了行番号</param>
+        public void SetLine(int Point_X, int Point_Y, int End_X, int End_Y)
         {
             try
             {
                 Excel.Range range;
 
                 Excel.Range cell = activateSheet.Cells;
-                // As in SetTextForRange, the last two arguments are the end column and end row.
-                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[Size_Height, Size_Width]);
+                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[End_Y, End_X]);
 
                 //線の種類を設定
                 range.Borders[Excel.XlBordersIndex.xlInsideVertical].LineStyle = Excel.XlLineStyle.xlLineStyleNone;
@@ -352,17 +350,17 @@ namespace CommonProcessLib.ExcelOutput
         /// </summary>
         /// <param name="Point_X">開始列番号</param>
         /// <param name="Point_Y">開始行番号</param>
-        /// <param name="Size_Width">列数</param>
-        /// <param name="Size_Height">行数</param>
+        /// <param name="End_X">終了列番号</param>
+        /// <param name="End_Y">終了行番号</param>
         /// <param name="colorName">カラー名</param>
-        public void SetColorForRange(int Point_X, int Point_Y, int Size_Width, int Size_Height, string  colorName)
+        public void SetColorForRange(int Point_X, int Point_Y, int End_X, int End_Y, string  colorName)
         {
             try
             {
                 Excel.Range range;
 
                 Excel.Range cell = activateSheet.Cells;
-                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[Size_Height, Size_Width]);
+                range = activateSheet.get_Range(cell[Point_Y, Point_X], cell[End_Y, End_X]);
 
                 // colorName must be RRGGBB hex, with no leading "#" and at least six characters.
                 // For example, "FF8000" gives r=255, g=128, b=0.
@@ -539,14 +537,13 @@ namespace CommonProcessLib.ExcelOutput
             book.Save();
         }
 
-        public void Paste(int startX, int startY, int endX, int endY, object[,] data)
+        public void Paste(int startX, int startY, int offsetX, int offsetY, object[,] data)
         {
             var insertStartRange =
                 (Excel.Range)activateSheet.Cells[startY, startX];
-            // endX and endY are offsets from the start, not end positions. The range spans endX+1
-            // columns and endY+1 rows, and data should match that shape.
+            // The range spans offsetX+1 columns and offsetY+1 rows, and data should match that shape.
             var insertEndRange =
-                (Excel.Range)activateSheet.Cells[startY + endY, startX + endX];
+                (Excel.Range)activateSheet.Cells[startY + offsetY, startX + offsetX];
             var insertRange = activateSheet.Range[insertStartRange, insertEndRange];
 
             // 選択されている範囲に貼り付け

@@ -97,7 +97,6 @@ namespace CommonProcessLib.Control.DataGridViewControl
                 // An index past the last row returns null. A negative index still throws from the
                 // Rows indexer.
                 if (rowIndex >= target.RowCount) return null;
-                DataGridViewRow row = target.Rows[rowIndex];
                 DataGridViewData[] data = new DataGridViewData[target.ColumnCount];
                 int index = 0;
                 foreach (DataGridViewCell cell in target.Rows[rowIndex].Cells)
@@ -129,9 +128,9 @@ namespace CommonProcessLib.Control.DataGridViewControl
                                 // Matching uses string forms, so a cell value of int 1 matches a
                                 // first-column value of "1". A match also needs a second column
                                 // for the label.
-                                if (dr[0].ToString().Equals(select.ToString()))
+                                if (dr[0].ToString().Equals(select))
                                 {
-                                    dData = new DataGridViewData(select.ToString(), dr[1].ToString());
+                                    dData = new DataGridViewData(select, dr[1].ToString());
                                     break;
                                 }
                             }
@@ -275,9 +274,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
                             // the entry has no table, dt stays null and RenewalComboBoxCell
                             // returns false.
                             if (dgvcData.dt != null) dt = dgvcData.dt.Copy();
-                            bool result = RenewalComboBoxCell(rowIndex, colIndex, dt);
-
-                            return result;
+                            return RenewalComboBoxCell(rowIndex, colIndex, dt);
                         }
                     }
                 }
@@ -388,8 +385,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
                     {
                         // The source is replaced with an empty table rather than null, so the cell
                         // stays bound with no entries.
-                        DataTable dtNull = new DataTable();
-                        combboBoxCell.DataSource = dtNull;
+                        combboBoxCell.DataSource = new DataTable();
                     }
                     return true;
                 }
@@ -695,11 +691,6 @@ namespace CommonProcessLib.Control.DataGridViewControl
                 // Nothing is pasted until Ctrl+C has filled the buffer.
                 if (copyBuffer == null) return false;
 
-                // 列名を取得する
-                DataGridViewColumnCollection col = target.Columns;
-
-                //コピー先の行
-                int copyRow = copyBuffer.Count;
                 //行の選択消す。
                 target.ClearSelection();
                 //選択したセルの数分カウント
@@ -855,19 +846,19 @@ namespace CommonProcessLib.Control.DataGridViewControl
         {
             try
             {
-                int selectCOlIndex, i;
+                int selectColIndex, i;
                 // The parameter target is the new entry. this.target is the grid.
                 if (target == null || target.colIndex >= this.target.ColumnCount)
                 {
                     return false;
                 }
                 //対象の列番号を取得
-                selectCOlIndex = target.colIndex;
+                selectColIndex = target.colIndex;
                 //変更前の列の情報を置き換え
                 for (i = 0; i < controlDataList.Count; i++)
                 {
                     DataGridViewControlData data = controlDataList[i];
-                    if (data.colIndex == selectCOlIndex)
+                    if (data.colIndex == selectColIndex)
                     {
                         controlDataList[i] = target;
                         break;
@@ -877,7 +868,7 @@ namespace CommonProcessLib.Control.DataGridViewControl
                 {
                     // Each cell in the column is set to "" before its list is rebuilt. The list is
                     // rebuilt only when the new entry is Isindispensable.
-                    row.Cells[selectCOlIndex].Value = string.Empty;
+                    row.Cells[selectColIndex].Value = string.Empty;
 
                     SetDataTableClone(target, row.Index);
                 }

@@ -168,7 +168,7 @@ namespace DatType.MasterCustomerReg
         {
             this.Index =0;
             this.CustomerID =0;
-            this.CustomerName = string.Empty; ;
+            this.CustomerName = string.Empty;
             this.Address1 = string.Empty;
             this.Address2 = string.Empty; 
             this.ResponsiblePartyName = string.Empty; 
@@ -188,10 +188,10 @@ namespace DatType.MasterCustomerReg
             this.TaxationMethod =0;
             this.TaxCategory=string.Empty;
             this.year =null;
-            this.PrivateVoucher = string.Empty; ;
+            this.PrivateVoucher = string.Empty;
             this.CustomerInputDate =null;
             this.BillingInputDate =null;
-            this.BillingName = string.Empty; ;
+            this.BillingName = string.Empty;
             this.TradeClassification =  string.Empty;
             this.CustomerSegments = string.Empty;
 

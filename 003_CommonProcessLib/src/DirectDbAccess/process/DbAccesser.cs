@@ -31,7 +31,7 @@ namespace CommonProcessLib.DirectDbAccess.process
         /// </summary>
         public  List<object>   SelectData2(string sql)
         {
-            List<object> fileList = new List<object>();
+            List<object> dataList = new List<object>();
 
             //引数必須
             NpgsqlConnection openCon = new NpgsqlConnection("Server=" + this.ipAddress
@@ -55,7 +55,7 @@ namespace CommonProcessLib.DirectDbAccess.process
                    for (int i = 0; i < reader.FieldCount; i++)
                    {
                         // Database NULLs arrive as DBNull.Value, not null.
-                        fileList.Add(reader[i]);
+                        dataList.Add(reader[i]);
                    }
                 }
             }
@@ -68,7 +68,7 @@ namespace CommonProcessLib.DirectDbAccess.process
                 openCon.Close();
                 openCon = null;
             }
-            return fileList;
+            return dataList;
         }
 
         public void UpdateData2(string sql)
@@ -204,8 +204,6 @@ namespace CommonProcessLib.DirectDbAccess.process
       
         public bool UpdateData(string sql)
         {
-            List<List<object>> dataList = new List<List<object>>();
-
             NpgsqlConnection conn =null;
             try
             {
