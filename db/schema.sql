@@ -1,4 +1,4 @@
--- PostgreSQL schema for the in-house system (plainest working form).
+-- PostgreSQL schema for the in-house system.
 -- Identifiers are unquoted, so PostgreSQL folds ASCII letters to lower case (業務id, 指示書no).
 -- Load into an empty UTF8 database: psql -d <db> -f db/schema.sql
 
